@@ -261,7 +261,7 @@ Module UserSettings
         End Select
     End Function
 
-    Public Sub ConfigDialog(ByVal dlg As OpenFileDialog, ByVal fmts As FileType())
+    Public Sub ConfigDialog(ByVal dlg As OpenFileDialog, ByVal ParamArray fmts As FileType())
         'sets various properties of the specified Open dialog
         dlg.CheckFileExists = True
         dlg.CheckPathExists = True
@@ -288,7 +288,7 @@ Module UserSettings
         ' "Open Text File".
         If fmts.Length = 0 Then dlg.Title = String.Format("Open {0} File", name)
     End Sub
-    Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal fmts As FileType())
+    Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal ParamArray fmts As FileType())
         'sets various properties of the specified Save dialog
         dlg.AddExtension = True
 

@@ -81,6 +81,7 @@ Public Class Main
         txtFile.DataBindings.Add(New System.Windows.Forms.Binding("Text", opts, "input_file"))
         txtOutDir.DataBindings.Add(New System.Windows.Forms.Binding("Text", opts, "output_dir"))
         txtPackage.DataBindings.Add(New System.Windows.Forms.Binding("Text", opts, "package_name"))
+        BindingFollow.Follow(Me)
     End Sub
 
     Private Sub Main_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load

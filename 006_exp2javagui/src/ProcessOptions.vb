@@ -36,7 +36,7 @@ Public Class ProcessOptions
         End Get
         Set(ByVal value As String)
             inputfile_list.Clear()
-            If String.IsNullOrEmpty(value) Then Return
+            If String.IsNullOrEmpty(value) Then value = String.Empty
             ' Splitting "a b.exp" "c.exp" on quotes yields `a b.exp`, ` ` and `c.exp`; the blank
             ' piece between names is dropped below, and a single name containing spaces stays
             ' whole.

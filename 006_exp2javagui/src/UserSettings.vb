@@ -215,7 +215,7 @@ Module UserSettings
         End Select
     End Function
     ' setup the file dialog with filters based on file type
-    Public Sub ConfigDialog(ByVal dlg As OpenFileDialog, ByVal fmts() As FileType)
+    Public Sub ConfigDialog(ByVal dlg As OpenFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.CheckFileExists = True
         dlg.CheckPathExists = True
         dlg.AddExtension = True
@@ -234,7 +234,7 @@ Module UserSettings
         dlg.Filter = s
         If fmts.Length = 0 Then dlg.Title = String.Format("Open {0} File", t1)
     End Sub
-    Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal fmts() As FileType)
+    Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.AddExtension = True
         Dim s, t1, t2 As String : s = String.Empty : t1 = String.Empty : t2 = String.Empty
         For i = 0 To fmts.Length - 1

@@ -310,7 +310,7 @@ Module UserSettings
         End Select
     End Function
 
-    Public Sub ConfigDialog(dlg As OpenFileDialog, fmts() As FileType)
+    Public Sub ConfigDialog(dlg As OpenFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.CheckFileExists = True
         dlg.CheckPathExists = True
         dlg.AddExtension = True
@@ -343,7 +343,7 @@ Module UserSettings
     End Sub
 
     'For save dialog
-    Public Sub ConfigDialog(dlg As SaveFileDialog, fmts() As FileType)
+    Public Sub ConfigDialog(dlg As SaveFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.AddExtension = True
 
         Dim flt As String = String.Empty

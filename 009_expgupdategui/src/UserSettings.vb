@@ -324,7 +324,7 @@ Module UserSettings
     ''' Builds one filter entry per format in order, and All Files is always appended last. The
     ''' title comes from the first format, and with an empty array it reads "Open Text File".
     ''' </summary>
-    Public Sub ConfigDialog(ByVal dlg As OpenFileDialog, ByVal fmts() As FileType)
+    Public Sub ConfigDialog(ByVal dlg As OpenFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.CheckFileExists = True
         dlg.CheckPathExists = True
         dlg.AddExtension = True
@@ -357,7 +357,7 @@ Module UserSettings
         End If
     End Sub
 
-    Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal fmts() As FileType)
+    Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.AddExtension = True
         Dim dlgfilter As String = String.Empty
         Dim filetype As String = String.Empty

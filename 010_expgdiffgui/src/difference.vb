@@ -718,7 +718,7 @@ Module UserSettings
   ''' the filter is "EXPRESS-G Diagrams (*.exg)|*.exg|All Files (*.*)|*.*" and the title is "Open
   ''' EXPRESS-G File".
   ''' </summary>
-  Public Sub ConfigDialog(dlg As OpenFileDialog, fmts As FileType())
+  Public Sub ConfigDialog(dlg As OpenFileDialog, ByVal ParamArray fmts As FileType())
     dlg.CheckFileExists = True
     dlg.CheckPathExists = True
     dlg.AddExtension = True
@@ -744,7 +744,7 @@ Module UserSettings
     If fmts.Length = 0 Then dlg.Title = String.Format("Open {0} File", name)
   End Sub
 
-  Public Sub ConfigDialog(dlg As SaveFileDialog, fmts As FileType())
+  Public Sub ConfigDialog(dlg As SaveFileDialog, ByVal ParamArray fmts As FileType())
     dlg.AddExtension = True
 
     Dim filters As String = String.Empty
