@@ -21,6 +21,7 @@ Public Class DlgAbout
         layout.FlowDirection = FlowDirection.TopDown
         layout.AutoSize = True
         For Each line As String In New String() {info.Title, String.Format("Version {0}", info.Version), info.Description, info.Copyright}
+            If String.IsNullOrEmpty(line) Then Continue For
             Dim lbl As New Label()
             lbl.AutoSize = True
             lbl.Text = line
