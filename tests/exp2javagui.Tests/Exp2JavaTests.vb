@@ -26,6 +26,20 @@ Public Class Exp2JavaJob
         Assert.Contains("missing.exp", TestUtil.TextInColor(win, Color.Red))
         Assert.Matches("DONE - .+\s*$", win.Text)
     End Sub
+
+    <Fact>
+    Public Sub StopEndsALongRun()
+        Dim win As New ProcessText()
+        win.CreateControl()
+        Dim finished As Boolean = False
+        AddHandler win.ProcessOutputFinished, Sub(s) finished = True
+        win.RunCommand("sleep", "60")
+        Assert.True(win.Running)
+        win.KillCommand()
+        TestUtil.PumpUntil(Function() finished, 10)
+        Assert.False(win.Running)
+        Assert.Contains("DONE", win.Text)
+    End Sub
 End Class
 
 Public Class Exp2JavaCommandLine
