@@ -258,13 +258,13 @@ Partial Class DlgCheckOptions
         Me.AcceptButton = Me.OK_Button
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.AutoSize = True
+        Me.AutoSize = False
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.CancelButton = Me.Cancel_Button
         Me.ClientSize = New System.Drawing.Size(467, 316)
-        Me.Controls.Add(Me.GroupBox2)
         Me.Controls.Add(Me.btnDefaults)
         Me.Controls.Add(Me.TableLayoutPanel1)
+        Me.Controls.Add(Me.GroupBox2)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "DlgCheckOptions"

@@ -121,9 +121,8 @@ Public Class ProcessOptions
         Set(ByVal value As String)
             inlst.Clear()
             If String.IsNullOrEmpty(value) Then
-                ' An empty value clears the list and returns before raising PropertyChanged, so
-                ' clearing sends no notification.
-                Exit Property
+                ' An empty value clears the list and, like any other value, tells the bound box.
+                value = String.Empty
             End If
             ' Splitting on the quote character turns "a.exp" "b c.exp" into a.exp, a space, and b
             ' c.exp. Unquoted text with spaces stays one name.
