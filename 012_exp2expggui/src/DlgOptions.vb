@@ -110,6 +110,7 @@ Public Class DlgOptions
 
         Me.txtWidth.DataBindings.Add(New Binding("Text", Me, "BoundWidth"))
         Me.txtHeight.DataBindings.Add(New Binding("Text", Me, "BoundHeight"))
+        BindingFollow.Follow(Me)
 
         dfltfont = New Font("Arial", 10, FontStyle.Regular, GraphicsUnit.Point)
     End Sub
@@ -181,7 +182,7 @@ Public Class DlgOptions
         opts = tmp
     End Sub
 
-    Private Sub RefStart_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub RefStart_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtRefStart.Validating
         Dim tb As TextBox = DirectCast(sender, TextBox)
         Dim v As Integer
 
