@@ -62,11 +62,11 @@ Public Class ProcessOptions
             Return """" & String.Join("""" & " """, inlst.ToArray) & """"
         End Get
         Set(ByVal value As String)
-            ' Null or empty clears the list and returns before PropertyChanged is raised.
+            ' Null or empty clears the list and, like any other value, tells the bound box.
             inlst.Clear()
 
             ' Break apart into array with " as delimiter
-            If String.IsNullOrEmpty(value) Then Return
+            If String.IsNullOrEmpty(value) Then value = String.Empty
             For Each f In value.Split(New Char() {""""c}, StringSplitOptions.RemoveEmptyEntries)
                 ' Splitting on quotes leaves the spaces between entries as pieces of their own;
                 ' whitespace-only pieces are dropped here.

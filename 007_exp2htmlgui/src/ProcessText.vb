@@ -1,4 +1,4 @@
-Imports System.ComponentModel.ISynchronizeInvoke
+Imports System.ComponentModel
 Imports System.Math
 Imports System.Runtime.InteropServices
 
