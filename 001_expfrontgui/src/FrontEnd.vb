@@ -151,6 +151,20 @@ Public MustInherit Class FrontEnd
     Protected Overridable Sub RunFinished()
     End Sub
 
+    ''' <summary>
+    ''' After a run, offers to open the file it wrote (as expgupdategui offers its diagram).
+    ''' </summary>
+    Protected Sub OfferToOpen(ByVal fn As String, ByVal what As String)
+        If Not IO.File.Exists(fn) Then Return
+        If MessageBox.Show(Me, "View " & what & " " & fn & "?", "View " & what,
+                           MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+            Try
+                Process.Start(fn)
+            Catch ex As Exception
+            End Try
+        End If
+    End Sub
+
     Public Property RunState() As RunStateEnum
         Get
             Return proc_rs

@@ -53,15 +53,7 @@ Public Class Main
     ''' Offers to open the page the run wrote, as expgupdategui offers its updated diagram.
     ''' </summary>
     Protected Overrides Sub RunFinished()
-        Dim page As String = opts.GetStartupHTMLFile()
-        If Not IO.File.Exists(page) Then Return
-        If MessageBox.Show(Me, "View HTML " & page & "?", "View HTML",
-                           MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-            Try
-                Process.Start(page)
-            Catch ex As Exception
-            End Try
-        End If
+        OfferToOpen(opts.GetStartupHTMLFile(), "HTML")
     End Sub
 
     Private Sub opts_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles opts.PropertyChanged

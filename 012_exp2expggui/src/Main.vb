@@ -51,15 +51,7 @@ Public Class Main
     ''' Offers to open the diagram the run wrote, as expgupdategui offers its updated diagram.
     ''' </summary>
     Protected Overrides Sub RunFinished()
-        Dim diagram As String = opts.GetStartupEXPGFile()
-        If Not IO.File.Exists(diagram) Then Return
-        If MessageBox.Show(Me, "View EXPRESS-G diagram " & diagram & "?", "View EXPRESS-G",
-                           MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-            Try
-                Process.Start(diagram)
-            Catch ex As Exception
-            End Try
-        End If
+        OfferToOpen(opts.GetStartupEXPGFile(), "EXPRESS-G diagram")
     End Sub
 
     Private Sub opts_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles opts.PropertyChanged
