@@ -18,7 +18,7 @@ fi
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0 failed=0
 for dll in tests/*/bin/*.Tests.dll; do
-  out=$(mono "$runner" "$dll" -noshadow 2>&1); echo "$out"
+  out=$(mono "$runner" "$dll" -noshadow -parallel none 2>&1); echo "$out"
   sum=$(echo "$out" | grep -Eo 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+' | tail -1)
   if [ -z "$sum" ]; then failed=$((failed + 1)); continue; fi
   read -r total errors fails <<<"$(echo "$sum" | grep -Eo '[0-9]+' | tr '\n' ' ')"

@@ -1,4 +1,6 @@
 using System;
+using System.Collections.Generic;
+using System.Text;
 using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Drawing;
@@ -202,6 +204,211 @@ namespace stepctl
         }
       return result;
     }
+
+    // Opens a STEP file into the view: the design, the native window (made once, filling this
+    // control) and the design's scene. False when the file cannot be read.
+    unsafe public bool Open(string filename)
+    {
+      IntPtr fn = Marshal.StringToHGlobalAnsi(filename);
+      RoseDesign* d = Module1.rose_read_design((sbyte*) fn);
+      Marshal.FreeHGlobal(fn);
+      if(d==null)
+        return false;
+      design = d;
+      gl = Module1.sg_make_scene(design);
+      if(glwin==null)
+        {
+          glwin = Module1.gl_control_create((HWND__*) Handle.ToPointer());
+          Control.FromHandle((IntPtr) glwin).MouseClick += GlClick;
+        }
+      Module1.gl_control_set_scene(glwin, gl);
+      return true;
+    }
+
+    // In a pick mode a click raises the event of that mode for the shape under the pointer.
+    unsafe void GlClick(object sender, MouseEventArgs e)
+    {
+      MouseModeValue mode = MouseMode;
+      if(((int) mode & VIEW_PICK)==0)
+        return;
+      double* pt = stackalloc double[3];
+      long eid = Module1.gl_control_pick(glwin, e.X, e.Y, pt);
+      if(eid==0)
+        return;
+      if(mode==MouseModeValue.PickFace)
+        raise_PickFace(eid, pt[0], pt[1], pt[2]);
+      else if(mode==MouseModeValue.PickEdge)
+        raise_PickEdge(eid, pt[0], pt[1], pt[2]);
+      else
+        raise_PickShape(eid, pt[0], pt[1], pt[2]);
+    }
+
+    static byte[] Ansi(string s)
+    {
+      return Encoding.Default.GetBytes(s + "\0");
+    }
+
+    // The ids of the instances of a type, in file order.
+    unsafe List<long> Extent(string type)
+    {
+      List<long> ids = new List<long>();
+      if(design==null)
+        return ids;
+      fixed(byte* t = Ansi(type))
+        for(int i=0; i<Module1.rose_extent_size(design, (sbyte*) t); i++)
+          ids.Add(Module1.rose_object_id(Module1.rose_extent_get(design, (sbyte*) t, i)));
+      return ids;
+    }
+
+    // The id of the instance that an attribute refers to; 0 for none.
+    unsafe long GetRefID(long eid, string att)
+    {
+      RoseObject* ro = (design==null || eid==0)? null : Module1.rose_find_object(design, (uint) eid);
+      if(ro==null)
+        return 0;
+      fixed(byte* a = Ansi(att))
+        ro = Module1.rose_get_attribute_obj(ro, (sbyte*) a, 0);
+      return ro==null? 0 : Module1.rose_object_id(ro);
+    }
+
+    // The instances of a type whose attribute refers to eid.
+    List<long> GetUsers(string type, string att, long eid)
+    {
+      return Extent(type).FindAll(id => GetRefID(id, att)==eid);
+    }
+
+    unsafe string GetStringAtt(long eid, string att)
+    {
+      fixed(byte* a = Ansi(att))
+        return GetEntityStringAtt(eid, (sbyte*) a);
+    }
+
+    // Product definitions that no next_assembly_usage_occurrence names as its child.
+    public List<long> GetProductRoots()
+    {
+      List<long> used = Extent("next_assembly_usage_occurrence").ConvertAll(id => GetRefID(id, "related_product_definition"));
+      return Extent("product_definition").FindAll(id => !used.Contains(id));
+    }
+
+    public List<long> GetProductRels(long pdef_id)
+    {
+      return GetUsers("next_assembly_usage_occurrence", "relating_product_definition", pdef_id);
+    }
+
+    public long GetRelChildProduct(long rel_id)
+    {
+      return GetRefID(rel_id, "related_product_definition");
+    }
+
+    public List<long> GetProductShapes(long pdef_id)
+    {
+      List<long> ids = new List<long>();
+      foreach(long pds in GetUsers("product_definition_shape", "definition", pdef_id))
+        foreach(long sdr in GetUsers("shape_definition_representation", "definition", pds))
+          ids.Add(GetRefID(sdr, "used_representation"));
+      return ids;
+    }
+
+    // Shape representations that no product and no shape relation holds.
+    public List<long> GetShapeRoots()
+    {
+      List<long> held = Extent("shape_definition_representation").ConvertAll(id => GetRefID(id, "used_representation"));
+      held.AddRange(Extent("shape_representation_relationship").ConvertAll(id => GetRefID(id, "rep_2")));
+      return Extent("shape_representation").FindAll(id => !held.Contains(id));
+    }
+
+    public List<long> GetShapeRels(long shape_id)
+    {
+      return GetUsers("shape_representation_relationship", "rep_1", shape_id);
+    }
+
+    public long GetRelChildShape(long rel_id)
+    {
+      return GetRefID(rel_id, "rep_2");
+    }
+
+    // The occurrence that a shape relation places: the definition of the product_definition_shape
+    // that a context_dependent_shape_representation ties to the relation; 0 for none.
+    public long GetProductRelFromShapeRel(long rel_id)
+    {
+      foreach(long cdsr in GetUsers("context_dependent_shape_representation", "representation_relation", rel_id))
+        return GetRefID(GetRefID(cdsr, "represented_product_relation"), "definition");
+      return 0;
+    }
+
+    public long GetProductFormationID(long pdef_id)
+    {
+      return GetRefID(pdef_id, "formation");
+    }
+
+    public long GetProductBaseID(long pdef_id)
+    {
+      return GetRefID(GetProductFormationID(pdef_id), "of_product");
+    }
+
+    // The id of the product.
+    public string GetProductIdentifier(long pdef_id)
+    {
+      return GetInstanceIdAtt(GetProductBaseID(pdef_id));
+    }
+
+    public string GetInstanceIdAtt(long eid)
+    {
+      return GetStringAtt(eid, "id");
+    }
+
+    public string GetInstanceNameAtt(long eid)
+    {
+      return GetStringAtt(eid, "name");
+    }
+
+    public string GetInstanceDescAtt(long eid)
+    {
+      return GetStringAtt(eid, "description");
+    }
+
+    unsafe public bool IsSceneGraph(long eid)
+    {
+      return gl!=null && Module1.sg_has_node(gl, (uint) eid);
+    }
+
+    unsafe public bool IsVisible(long eid)
+    {
+      return Module1.sg_get_visible(gl, (uint) eid);
+    }
+
+    unsafe public void VisibleInstance(long eid, bool yn)
+    {
+      Module1.sg_set_visible(gl, (uint) eid, yn);
+    }
+
+    unsafe public void VisibleAll()
+    {
+      Module1.sg_show_all(gl);
+    }
+
+    // rgb as Color.ToArgb gives it.
+    unsafe public void ColorInstance(long eid, int rgb)
+    {
+      Module1.sg_set_color(gl, (uint) eid, rgb);
+    }
+
+    // all: every instance, not only eid, goes back to the default colour.
+    unsafe public void ColorDefault(long eid, bool all)
+    {
+      Module1.sg_reset_color(gl, (uint) eid, all);
+    }
+
+    unsafe public void TransparentInstance(long eid, bool yn)
+    {
+      Module1.sg_set_transparent(gl, (uint) eid, yn);
+    }
+
+    unsafe public void TransparentDefault(long eid, bool all)
+    {
+      Module1.sg_reset_transparent(gl, (uint) eid, all);
+    }
+
     unsafe RoseDesign* design;
     unsafe HWND__* glwin;
     unsafe SGRoot* gl;
