@@ -7,7 +7,8 @@ Imports System.Drawing.Printing
 ''' (Stop while a run goes on) and Clear, and the tool's output in a ProcessText. It takes files
 ''' from the command line, from drag and drop and from the recent list, and keeps its layout and
 ''' recent files in the registry. A part's Main inherits it, puts its option controls into
-''' optpanel (and its menu items into mnu_tools) and fills in the members below.
+''' optpanel (and its menu items into mnu_tools), hands its ProcessOptions to options and
+''' overrides what differs below.
 ''' </summary>
 Public MustInherit Class FrontEnd
     Inherits Form
@@ -112,19 +113,54 @@ Public MustInherit Class FrontEnd
     End Sub
 
     ''' <summary>
+    ''' The part's ProcessOptions. Each part has its own class, so the members that the window
+    ''' calls on it (execname, IsEmptyInputFile, SetMultiInputFile or input_file, CommandLine,
+    ''' GetWorkingDirFromInputFile, SaveUserSettings) are bound when they are called.
+    ''' </summary>
+    Protected options As Object
+
+    ''' <summary>
     ''' The program that RunJob starts, for the message when it cannot be found.
     ''' </summary>
-    Protected MustOverride ReadOnly Property ExecName() As String
-    Protected MustOverride Function IsEmptyInput() As Boolean
+    Protected Overridable ReadOnly Property ExecName() As String
+        Get
+            Return options.execname
+        End Get
+    End Property
+
+    Protected Overridable Function IsEmptyInput() As Boolean
+        Return options.IsEmptyInputFile()
+    End Function
+
     ''' <summary>
     ''' Takes the files of Open, a drop, the command line or a recent-file entry.
     ''' </summary>
-    Protected MustOverride Sub SetInputFiles(ByVal files() As String)
+    Protected Overridable Sub SetInputFiles(ByVal files() As String)
+        If multiFiles Then
+            options.SetMultiInputFile(files)
+        Else
+            options.input_file = files(0)
+        End If
+    End Sub
+
     Protected MustOverride Sub ClearOptions()
+
+    ''' <summary>
+    ''' The folder the tool runs in.
+    ''' </summary>
+    Protected Overridable Function WorkingDir() As String
+        Return options.GetWorkingDirFromInputFile()
+    End Function
+
     ''' <summary>
     ''' Starts the tool in procwin and saves the options; returns the file for the recent list.
     ''' </summary>
-    Protected MustOverride Function RunJob() As String
+    Protected Overridable Function RunJob() As String
+        procwin.RunCommand(options.execname, options.CommandLine(), WorkingDir())
+        options.SaveUserSettings()
+        If multiFiles Then Return options.GetMultiInputFiles()(0)
+        Return options.input_file
+    End Function
 
     ''' <summary>
     ''' Asks for the input when Start finds none; False leaves the run unstarted.

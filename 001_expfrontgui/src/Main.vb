@@ -24,6 +24,7 @@ Public Class Main
         chkShtoloFile.Checked = o.do_shtolo_file
         txtShtoloFile.Text = o.txt_shtolo_file
         opts = o
+        options = opts
 
         txtFile.DataBindings.Add(New Binding("Text", opts, "input_file"))
         txtWorkset.DataBindings.Add(New Binding("Text", opts, "workingset_file"))
@@ -32,32 +33,15 @@ Public Class Main
         Option_Changed(Me, Nothing)
     End Sub
 
-    Protected Overrides ReadOnly Property ExecName() As String
-        Get
-            Return opts.execname
-        End Get
-    End Property
-
-    Protected Overrides Function IsEmptyInput() As Boolean
-        Return opts.IsEmptyInputFile()
-    End Function
-
-    Protected Overrides Sub SetInputFiles(ByVal files() As String)
-        opts.SetMultiInputFile(files)
-    End Sub
-
     Protected Overrides Sub ClearOptions()
         opts.input_file = Nothing
         opts.workingset_file = Nothing
     End Sub
 
-    Protected Overrides Function RunJob() As String
+    Protected Overrides Function WorkingDir() As String
         ' The compiler runs in the folder that CommandLine makes the input names relative to.
-        Dim wdir As String = opts.working_dir
-        If String.IsNullOrEmpty(wdir) Then wdir = opts.GetWorkingDirFromInputFile()
-        procwin.RunCommand(opts.execname, opts.CommandLine(), wdir)
-        opts.SaveUserSettings()
-        Return opts.GetMultiInputFiles()(0)
+        If String.IsNullOrEmpty(opts.working_dir) Then Return opts.GetWorkingDirFromInputFile()
+        Return opts.working_dir
     End Function
 
     Private Sub ShowOptions()

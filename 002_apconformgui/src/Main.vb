@@ -12,6 +12,7 @@ Public Class Main
         MyBase.New(False, UserSettings.FileType.stp)
         InitializeComponent()
         opts = New ProcessOptions()
+        options = opts
         opts.LoadUserSettings()
         txtFile.DataBindings.Add(New Binding("Text", opts, "input_file"))
         txtType.DataBindings.Add(New Binding("Text", opts, "only_type"))
@@ -32,32 +33,12 @@ Public Class Main
         AddHandler txtInstance.TextChanged, AddressOf Instance_TextChanged
     End Sub
 
-    Protected Overrides ReadOnly Property ExecName() As String
-        Get
-            Return opts.execname
-        End Get
-    End Property
-
-    Protected Overrides Function IsEmptyInput() As Boolean
-        Return opts.IsEmptyInputFile()
-    End Function
-
-    Protected Overrides Sub SetInputFiles(ByVal files() As String)
-        opts.input_file = files(0)
-    End Sub
-
     Protected Overrides Sub ClearOptions()
         opts.input_file = Nothing
         opts.only_type = Nothing
         opts.only_rule = Nothing
         txtInstance.Clear()
     End Sub
-
-    Protected Overrides Function RunJob() As String
-        procwin.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        opts.SaveUserSettings()
-        Return opts.input_file
-    End Function
 
     ''' <summary>
     ''' The type, rule and instance boxes and the checks reach the command line only with syntax

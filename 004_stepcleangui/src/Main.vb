@@ -11,35 +11,16 @@ Public Class Main
         MyBase.New(False, UserSettings.FileType.stp)
         InitializeComponent()
         opts = New ProcessOptions()
+        options = opts
         opts.LoadUserSettings()
         txtFile.DataBindings.Add(New Binding("Text", opts, "input_file"))
         BindingFollow.Follow(Me)
         lblOptions.Text = opts.ToString()
     End Sub
 
-    Protected Overrides ReadOnly Property ExecName() As String
-        Get
-            Return opts.execname
-        End Get
-    End Property
-
-    Protected Overrides Function IsEmptyInput() As Boolean
-        Return opts.IsEmptyInputFile()
-    End Function
-
-    Protected Overrides Sub SetInputFiles(ByVal files() As String)
-        opts.input_file = files(0)
-    End Sub
-
     Protected Overrides Sub ClearOptions()
         opts.input_file = Nothing
     End Sub
-
-    Protected Overrides Function RunJob() As String
-        procwin.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        opts.SaveUserSettings()
-        Return opts.input_file
-    End Function
 
     Private Sub File_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFile.Click
         mnu_open.PerformClick()

@@ -12,6 +12,7 @@ Public Class Main
         MyBase.New(True, UserSettings.FileType.exp)
         InitializeComponent()
         opts = New ProcessOptions()
+        options = opts
         opts.LoadUserSettings()
         txtFile.DataBindings.Add(New Binding("Text", opts, "input_file"))
         txtOutDir.DataBindings.Add(New Binding("Text", opts, "output_dir"))
@@ -22,32 +23,11 @@ Public Class Main
         lblDesc.Text = opts.ToString()
     End Sub
 
-    Protected Overrides ReadOnly Property ExecName() As String
-        Get
-            Return opts.execname
-        End Get
-    End Property
-
-    Protected Overrides Function IsEmptyInput() As Boolean
-        Return opts.IsEmptyInputFile()
-    End Function
-
-    Protected Overrides Sub SetInputFiles(ByVal files() As String)
-        opts.SetMultiInputFile(files)
-    End Sub
-
     Protected Overrides Sub ClearOptions()
         opts.input_file = Nothing
         opts.output_dir = Nothing
         opts.html_title = Nothing
     End Sub
-
-    Protected Overrides Function RunJob() As String
-        ' Relative inputs and output are given relative to the first input's folder.
-        procwin.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        opts.SaveUserSettings()
-        Return opts.GetMultiInputFiles()(0)
-    End Function
 
     ''' <summary>
     ''' Offers to open the page the run wrote, as expgupdategui offers its updated diagram.

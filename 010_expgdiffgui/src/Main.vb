@@ -11,6 +11,7 @@ Public Class Main
         MyBase.New(True, UserSettings.FileType.expg)
         InitializeComponent()
         opts = New ProcessOptions()
+        options = opts
         opts.LoadUserSettings()
         txtFile.DataBindings.Add(New Binding("Text", opts, "input_file"))
         txtFile2.DataBindings.Add(New Binding("Text", opts, "input_file2"))
@@ -30,12 +31,6 @@ Public Class Main
         AddHandler cbAdd.SelectedIndexChanged, AddressOf Options_Changed
         AddHandler cbDelete.SelectedIndexChanged, AddressOf Options_Changed
     End Sub
-
-    Protected Overrides ReadOnly Property ExecName() As String
-        Get
-            Return opts.execname
-        End Get
-    End Property
 
     Protected Overrides Function IsEmptyInput() As Boolean
         Return opts.IsEmptyInputFile() OrElse opts.IsEmptyInputFile2()

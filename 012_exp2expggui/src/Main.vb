@@ -11,6 +11,7 @@ Public Class Main
         MyBase.New(True, UserSettings.FileType.exp)
         InitializeComponent()
         opts = New ProcessOptions()
+        options = opts
         opts.LoadUserSettings()
         txtFile.DataBindings.Add(New Binding("Text", opts, "input_file"))
         txtOutput.DataBindings.Add(New Binding("Text", opts, "output_file"))
@@ -21,31 +22,11 @@ Public Class Main
         lblOptions.Text = opts.ToString()
     End Sub
 
-    Protected Overrides ReadOnly Property ExecName() As String
-        Get
-            Return opts.execname
-        End Get
-    End Property
-
-    Protected Overrides Function IsEmptyInput() As Boolean
-        Return opts.IsEmptyInputFile()
-    End Function
-
-    Protected Overrides Sub SetInputFiles(ByVal files() As String)
-        opts.SetMultiInputFile(files)
-    End Sub
-
     Protected Overrides Sub ClearOptions()
         opts.input_file = Nothing
         opts.output_file = Nothing
         opts.workingset_file = Nothing
     End Sub
-
-    Protected Overrides Function RunJob() As String
-        procwin.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        opts.SaveUserSettings()
-        Return opts.GetMultiInputFiles()(0)
-    End Function
 
     ''' <summary>
     ''' Offers to open the diagram the run wrote, as expgupdategui offers its updated diagram.
