@@ -33,6 +33,18 @@ Public Module TestUtil
     End Sub
 
     ''' <summary>
+    ''' Runs a command in a part's ProcessText (each part has its own class, so the call is late
+    ''' bound) and pumps messages until the run has written its DONE line.
+    ''' </summary>
+    Public Function RunToEnd(Of T As RichTextBox)(ByVal win As T, ByVal exec As String, ByVal args As String, Optional ByVal dir As String = Nothing) As T
+        win.CreateControl()
+        Dim proc As Object = win
+        proc.RunCommand(exec, args, dir)
+        PumpUntil(Function() win.Text.Contains("DONE - "))
+        Return win
+    End Function
+
+    ''' <summary>
     ''' The text of a RichTextBox that is shown in the given colour.
     ''' </summary>
     Public Function TextInColor(ByVal box As RichTextBox, ByVal color As Color) As String

@@ -17,9 +17,7 @@ Public Class ApConformJob
         opts.do_check = ProcessOptions.CheckEnum.SyntaxOptions
         opts.do_where = True
         Dim win As New ProcessText()
-        win.CreateControl()
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() win.Text.Contains("DONE - "))
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
         Assert.Contains("check -where", win.Text)
         Assert.Contains("#1 CARTESIAN_POINT: ok", win.Text)
         Assert.Contains("#3 AXIS2_PLACEMENT_3D: refers to #9, which does not exist", win.Text)
@@ -27,8 +25,7 @@ Public Class ApConformJob
         Assert.Matches("DONE - .+\s*$", win.Text)
 
         opts.input_file = Path.Combine(dir, "missing.stp")
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() win.Text.Contains("DONE - "))
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
         Assert.Contains("missing.stp", TestUtil.TextInColor(win, Color.Red))
         Assert.Matches("DONE - .+\s*$", win.Text)
     End Sub

@@ -3,13 +3,7 @@ Imports exp2expggui
 
 Public Class Exp2ExpgJob
     Private Shared Function Run(ByVal opts As ProcessOptions) As ProcessText
-        Dim win As New ProcessText()
-        win.CreateControl()
-        Dim finished As Boolean = False
-        AddHandler win.ProcessOutputFinished, Sub(s) finished = True
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() finished)
-        Return win
+        Return TestUtil.RunToEnd(New ProcessText(), opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
     End Function
 
     ' The job as Main joins it: the dialog's OK fills the options, ProcessText runs the layout

@@ -23,12 +23,8 @@ Public Class Exp2HtmlJob
         End Using
 
         Dim win As New ProcessText()
-        win.CreateControl()
-        Dim finished As Boolean = False
-        AddHandler win.ProcessOutputFinished, Sub(s) finished = True
         win.ShowCommandLine = True
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() finished)
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
 
         Assert.Contains("Option -comment-after", win.Text)
         Assert.Contains("Option -maxsubtypes 4", win.Text)

@@ -14,12 +14,8 @@ Public Class Exp2JavaJob
         opts.package_name = "org.demo"
 
         Dim win As New ProcessText()
-        win.CreateControl()
-        Dim finished As Boolean = False
-        AddHandler win.ProcessOutputFinished, Sub(s) finished = True
         win.ShowCommandLine = True
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() finished)
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
 
         Assert.Contains("wrote", win.Text)
         Assert.True(File.Exists(Path.Combine(dir, "classes", "org", "demo", "Point.java")))

@@ -26,12 +26,8 @@ Public Class ExpFrontJob
         cxx.OK_Button.PerformClick()
 
         Dim win As New ProcessText()
-        win.CreateControl()
-        Dim finished As Boolean = False
-        AddHandler win.ProcessOutputFinished, Sub(s) finished = True
         win.ShowCommandLine = True
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() finished)
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
 
         Assert.Contains("expfront -level 1 -classes -prefix X -hext hpp -rose -writenone a.exp missing.exp", win.Text)
         Assert.Contains("ENTITY point", win.Text)

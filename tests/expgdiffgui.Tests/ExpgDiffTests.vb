@@ -8,13 +8,7 @@ Public Class ExpgDiffJob
     End Function
 
     Private Shared Function Run(ByVal opts As ProcessOptions) As ProcessText
-        Dim win As New ProcessText()
-        win.CreateControl()
-        Dim finished As Boolean = False
-        AddHandler win.ProcessOutputFinished, Sub(s) finished = True
-        win.RunCommand(opts.execname, opts.CommandLine())
-        TestUtil.PumpUntil(Function() finished)
-        Return win
+        Return TestUtil.RunToEnd(New ProcessText(), opts.execname, opts.CommandLine())
     End Function
 
     ' The job as Main joins it: the two diagrams and the chosen colours reach the difference

@@ -28,17 +28,14 @@ Public Class StepCleanJob
         dlg.OK_Button.PerformClick()
 
         Dim win As New ProcessText()
-        win.CreateControl()
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() win.Text.Contains("DONE - "))
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
         Assert.Contains("CARTESIAN_POINT: #1 #2 have the same values, would merge into #1", win.Text)
         Assert.DoesNotContain("DIRECTION:", win.Text)
         Assert.Contains("#8 CARTESIAN_POINT: not reached from a root type", win.Text)
         Assert.Matches("DONE - .+\s*$", win.Text)
 
         opts.input_file = Path.Combine(dir, "missing.stp")
-        win.RunCommand(opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
-        TestUtil.PumpUntil(Function() win.Text.Contains("DONE - "))
+        TestUtil.RunToEnd(win, opts.execname, opts.CommandLine(), opts.GetWorkingDirFromInputFile())
         Assert.Contains("missing.stp", TestUtil.TextInColor(win, Color.Red))
     End Sub
 End Class
