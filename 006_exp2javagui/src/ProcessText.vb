@@ -189,6 +189,9 @@ Public Class ProcessText
     ''' until FinishOutput, so error text appears after all standard output rather than mixed in.
     ''' </summary>
     Private Sub BatchUpdate(ByVal sender As Object, ByVal e As ElapsedEventArgs)
+        ' A tick queued while the window was busy arrives after the timer was stopped; it is stale,
+        ' and letting it through would finish the run twice.
+        If Not batch_timer.Enabled Then Return
         AppendText(batch_stdout_sb.ToString)
         ScrollToCaret()
         batch_stdout_sb.Length = 0

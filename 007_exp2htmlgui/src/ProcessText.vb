@@ -171,6 +171,9 @@ Public Class ProcessText : Inherits System.Windows.Forms.RichTextBox
 
     ' Handler for when the batch_timer fires
     Private Sub BatchUpdate(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs)
+        ' A tick queued while the window was busy arrives after the timer was stopped; it is stale,
+        ' and letting it through would finish the run twice.
+        If Not batch_timer.Enabled Then Return
         Me.AppendText(batch_stdout_sb.ToString)
         Me.ScrollToCaret()
         batch_stdout_sb.Length = 0

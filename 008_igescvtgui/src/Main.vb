@@ -60,6 +60,7 @@ Public Class Main
         txtFolder.DataBindings.Add(New Binding("Text", opts, "output_dir"))
         chkVerbose.DataBindings.Add(New Binding("Checked", opts, "do_verbose"))
         chkNulls.DataBindings.Add(New Binding("Checked", opts, "do_nulls"))
+        BindingFollow.Follow(Me)
 
         ' The saved direction is applied before the handlers are attached below, so this does not
         ' clear the file or rewrite do_convert.

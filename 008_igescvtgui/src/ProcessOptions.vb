@@ -106,10 +106,10 @@ Implements INotifyPropertyChanged
 
                 _outfn = _outfn.Trim()
                 _outfn = _outfn.Trim(Path.GetInvalidPathChars())
-
-                RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("output_dir"))
-                Changed()
             End If
+
+            RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("output_dir"))
+            Changed()
         End Set
     End Property
     Private _changed As Boolean

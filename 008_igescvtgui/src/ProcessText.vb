@@ -191,6 +191,9 @@ Inherits RichTextBox
     ''' updated at most every 250 ms.
     ''' </summary>
     Private Sub BatchUpdate(ByVal sender As Object, ByVal e As ElapsedEventArgs)
+        ' A tick queued while the window was busy arrives after the timer was stopped; it is stale,
+        ' and letting it through would finish the run twice.
+        If Not batch_timer.Enabled Then Return
         Me.AppendText(batch_stdout_sb.ToString())
         Me.ScrollToCaret()
         batch_stdout_sb.Length = 0

@@ -110,6 +110,7 @@ Public Class Main
         ' boxes.
         Me.txtFile.DataBindings.Add(New Binding("Text", opts, "input_expg"))
         Me.txtFile2.DataBindings.Add(New Binding("Text", opts, "input_exp"))
+        BindingFollow.Follow(Me)
         ' Verbose is not bound. This copies the saved value once, and Verbose_CheckedChanged keeps
         ' opts in step afterwards.
         Me.chkVerbose.Checked = opts.do_verbose

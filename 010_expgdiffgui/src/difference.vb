@@ -361,6 +361,9 @@ Public Class ProcessText
   End Sub
 
   Private Sub BatchUpdate(sender As Object, e As ElapsedEventArgs)
+    ' A tick queued while the window was busy arrives after the timer was stopped; it is stale,
+    ' and letting it through would finish the run twice.
+    If Not batch_timer.Enabled Then Return
     AppendText(batch_stdout_sb.ToString())
     ScrollToCaret()
     batch_stdout_sb.Length = 0
