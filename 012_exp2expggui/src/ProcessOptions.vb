@@ -41,8 +41,8 @@ Public Class ProcessOptions
         End Get
         Set(ByVal value As String)
             inlst.Clear()
-            ' An empty value leaves no files and returns before PropertyChanged is raised.
-            If String.IsNullOrEmpty(value) Then Return
+            ' An empty value leaves no files and, like any other value, tells the bound box.
+            If String.IsNullOrEmpty(value) Then value = String.Empty
             ' The split is on quote characters only, so one unquoted path containing spaces stays
             ' whole. "a.exp" "b.exp" splits to a.exp, a single space, and b.exp. The space piece
             ' is skipped below.

@@ -172,3 +172,23 @@ Public Class Exp2ExpgSettings
         Assert.Equal(opts.ToString(), again.ToString())
     End Sub
 End Class
+
+Public Class Exp2ExpgMainForm
+    ' The bound boxes of Main show dropped files, and Clear empties them.
+    <Fact>
+    Public Sub FilesShowAndClearEmptiesTheBoxes()
+        Using f As New Main()
+            f.Show()
+            Dim dir As String = TestUtil.NewFolder()
+            Dim a As String = TestUtil.WriteFile(dir, "a.exp", TestUtil.SampleExpress)
+            f.txtOutput.Text = "out.exg"
+            f.txtOutput.DataBindings(0).WriteValue()
+            Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {a}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+            GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, New Object() {drop})
+            Assert.Equal(a, f.txtFile.Text)
+            f.btnClear.PerformClick()
+            Assert.Equal(exp2expggui.My.Resources.FilePrompt, f.txtFile.Text)
+            Assert.Equal("", f.txtOutput.Text)
+        End Using
+    End Sub
+End Class
