@@ -41,7 +41,7 @@ Public Class Main
     End Sub
 
     Private Sub File_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFile.Click
-        If AskForInput() Then btnStart.Select()
+        mnu_open.PerformClick()
     End Sub
 
     ''' <summary>

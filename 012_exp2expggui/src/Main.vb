@@ -40,7 +40,7 @@ Public Class Main
     End Sub
 
     Private Sub File_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnFile.Click
-        If AskForInput() Then btnStart.Select()
+        mnu_open.PerformClick()
     End Sub
 
     Private Sub Output_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnOutput.Click
