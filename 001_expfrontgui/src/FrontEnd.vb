@@ -77,9 +77,9 @@ Public MustInherit Class FrontEnd
         optpanel.Dock = DockStyle.Fill
         toppanel.Controls.AddRange(New Control() {optpanel, buttons, appicon})
 
-        mnu_open = New ToolStripMenuItem("&Open...", Nothing, Nothing, Keys.Control Or Keys.O)
-        mnu_save = New ToolStripMenuItem("&Save Results...", Nothing, Nothing, Keys.Control Or Keys.S)
-        mnu_print = New ToolStripMenuItem("&Print...", Nothing, Nothing, Keys.Control Or Keys.P)
+        mnu_open = New ToolStripMenuItem("&Open...") With {.ShortcutKeys = Keys.Control Or Keys.O}
+        mnu_save = New ToolStripMenuItem("&Save Results...") With {.ShortcutKeys = Keys.Control Or Keys.S}
+        mnu_print = New ToolStripMenuItem("&Print...") With {.ShortcutKeys = Keys.Control Or Keys.P}
         mnu_preview = New ToolStripMenuItem("Print Pre&view")
         mnu_mru_files = New ToolStripMenuItem("Recent Files")
         mnu_exit = New ToolStripMenuItem("E&xit")

@@ -591,7 +591,7 @@ Public Class ProcessOptions
             ' Files under the working directory are passed relative to it, matched
             ' case-insensitively. For example, with C:\work, the file C:\Work\sub\a.exp becomes
             ' sub\a.exp. Files elsewhere keep their full path.
-            If Not String.IsNullOrEmpty(inf) AndAlso inf.StartsWith(wdir, StringComparison.OrdinalIgnoreCase) Then
+            If Not String.IsNullOrEmpty(inf) AndAlso inf.StartsWith(wdir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                 inf = inf.Remove(0, wdir.Length)
                 'strip leading backslashes
                 inf = inf.TrimStart({IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar})

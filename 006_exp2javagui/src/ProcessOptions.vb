@@ -173,7 +173,7 @@ Public Class ProcessOptions
                 ' Files under the working folder are passed relative to it, e.g. C:\data\a.exp
                 ' with C:\data becomes a.exp, which only resolves if the converter runs in that
                 ' folder.
-                If Not String.IsNullOrEmpty(s) AndAlso s.StartsWith(working_dir, StringComparison.OrdinalIgnoreCase) Then
+                If Not String.IsNullOrEmpty(s) AndAlso s.StartsWith(working_dir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                     s = s.Remove(0, working_dir.Length)
                     s = s.TrimStart(New Char() {IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar})
                 End If

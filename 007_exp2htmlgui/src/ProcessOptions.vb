@@ -331,7 +331,7 @@ Public Class ProcessOptions
             ' Inputs under the first file's directory are passed relative to it, matched ignoring
             ' case, e.g. C:\s\sub\a.exp with C:\s becomes sub\a.exp. Such paths resolve only when
             ' the tool runs in that directory.
-            If Not String.IsNullOrEmpty(f) AndAlso f.StartsWith(wkg_dir, StringComparison.OrdinalIgnoreCase) Then
+            If Not String.IsNullOrEmpty(f) AndAlso f.StartsWith(wkg_dir.TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                 f = f.Remove(0, wkg_dir.Length)
                 f = f.TrimStart(New Char() {Path.DirectorySeparatorChar, Path.AltDirectorySeparatorChar})
             End If

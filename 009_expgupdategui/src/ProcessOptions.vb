@@ -162,7 +162,7 @@ Public Class ProcessOptions : Implements INotifyPropertyChanged
             If Not String.IsNullOrEmpty(infn) Then
                 ' Inputs under the first file's directory become relative, e.g. C:\s\a.exp with
                 ' directory C:\s gives a.exp. The layout tool then has to run in that directory.
-                If infn.StartsWith(inworkingdir, StringComparison.OrdinalIgnoreCase) Then
+                If infn.StartsWith(inworkingdir.TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                     infn = infn.Remove(0, inworkingdir.Length)
                     infn = infn.TrimStart(System.IO.Path.DirectorySeparatorChar, System.IO.Path.AltDirectorySeparatorChar)
                 End If

@@ -353,7 +353,7 @@ Public Class ProcessOptions
         For Each infn In inlst
             If String.IsNullOrEmpty(infn) Then Continue For
             If Not String.IsNullOrEmpty(infn) AndAlso _
-                infn.StartsWith(sdir, StringComparison.OrdinalIgnoreCase) Then
+                infn.StartsWith(sdir.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar, StringComparison.OrdinalIgnoreCase) Then
                 infn = infn.Remove(0, sdir.Length).TrimStart( _
                  IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar)
             End If

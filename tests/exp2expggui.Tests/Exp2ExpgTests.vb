@@ -54,12 +54,12 @@ Public Class Exp2ExpgCommandLine
     Public Sub OutputGetsTheExgExtensionBesideTheFirstInput()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "models")
         Dim opts As New ProcessOptions()
-        opts.SetMultiInputFile(New String() {Path.Combine(dir, "a.exp"), Path.Combine(dir, "sub", "b.exp")})
+        opts.SetMultiInputFile(New String() {Path.Combine(dir, "a.exp"), Path.Combine(dir, "sub", "b.exp"), dir & "2/c.exp"})
         Assert.Equal(Path.Combine(dir, "a.exg"), opts.GetStartupEXPGFile())
-        Assert.Equal("-cuttopage -fulltree a.exp " & Path.Combine("sub", "b.exp"), opts.CommandLine())
+        Assert.Equal("-cuttopage -fulltree a.exp " & Path.Combine("sub", "b.exp") & " " & dir & "2/c.exp", opts.CommandLine())
 
         opts.output_file = "out.svg"
-        Assert.EndsWith("-f out.exg a.exp " & Path.Combine("sub", "b.exp"), opts.CommandLine())
+        Assert.Contains("-f out.exg a.exp " & Path.Combine("sub", "b.exp"), opts.CommandLine())
         Assert.Equal(Path.Combine(dir, "out.exg"), opts.GetStartupEXPGFile())
         opts.output_file = "/elsewhere/out.exg"
         Assert.Equal("/elsewhere/out.exg", opts.GetStartupEXPGFile())

@@ -43,14 +43,15 @@ Public Class Exp2HtmlOutput
         Dim dir As String = Path.Combine(Path.GetTempPath(), "data")
         Dim b As String = Path.Combine("sub", "b.exp")
         Dim opts As New ProcessOptions()
-        opts.SetMultiInputFile(New String() {Path.Combine(dir, "a.exp"), Path.Combine(dir, b)})
+        Dim c As String = Path.Combine(dir & "2", "c.exp")
+        opts.SetMultiInputFile(New String() {Path.Combine(dir, "a.exp"), Path.Combine(dir, b), c})
         Assert.Equal("express_html", opts.output_dir)
-        Assert.Equal("-comment-before -truncate a.exp " & b, opts.CommandLine())
+        Assert.Equal("-comment-before -truncate a.exp " & b & " " & c, opts.CommandLine())
         Assert.Equal(Path.Combine(dir, "express_html", "index.html"), opts.GetStartupHTMLFile())
 
         opts.do_frame = False
         Assert.Equal("express.html", opts.output_dir)
-        Assert.Equal("-onefile -truncate a.exp " & b, opts.CommandLine())
+        Assert.Equal("-onefile -truncate a.exp " & b & " " & c, opts.CommandLine())
         Assert.Equal(Path.Combine(dir, "express.html"), opts.GetStartupHTMLFile())
     End Sub
 

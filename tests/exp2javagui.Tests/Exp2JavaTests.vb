@@ -56,11 +56,11 @@ Public Class Exp2JavaCommandLine
         Dim opts As New ProcessOptions()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "my data")
         Dim outdir As String = Path.Combine(Path.GetTempPath(), "java out")
-        opts.SetMultiInputFile(New String() {Path.Combine(dir, "a b.exp"), Path.Combine(dir, "c.exp")})
+        opts.SetMultiInputFile(New String() {Path.Combine(dir, "a b.exp"), Path.Combine(dir, "c.exp"), Path.Combine(dir & "2", "d.exp")})
         opts.output_dir = outdir
         opts.package_name = "org.demo"
-        Assert.Equal("-o """ & outdir & """ -forceschema org.demo ""a b.exp"" c.exp", opts.CommandLine())
-        Assert.Equal("""" & Path.Combine(dir, "a b.exp") & """ """ & Path.Combine(dir, "c.exp") & """", opts.input_file)
+        Assert.Equal("-o """ & outdir & """ -forceschema org.demo ""a b.exp"" c.exp """ & Path.Combine(dir & "2", "d.exp") & """", opts.CommandLine())
+        Assert.StartsWith("""" & Path.Combine(dir, "a b.exp") & """ """ & Path.Combine(dir, "c.exp") & """", opts.input_file)
     End Sub
 
     <Fact>

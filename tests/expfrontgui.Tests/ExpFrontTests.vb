@@ -88,11 +88,12 @@ Public Class ExpFrontCommandLine
         Dim a As String = Path.Combine(dir, "a b.exp")
         Dim c As String = Path.Combine(dir, "sub", "c.exp")
         Dim d As String = Path.Combine(other, "d.exp")
+        Dim e As String = Path.Combine(other & "2", "e.exp")
         Dim opts As New ProcessOptions()
-        opts.input_file = """" & a & """ """ & c & """ " & d
-        Assert.Equal("-writenone ""a b.exp"" " & Path.Combine("sub", "c.exp") & " " & d, opts.CommandLine())
+        opts.input_file = """" & a & """ """ & c & """ """ & e & """ " & d
+        Assert.Equal("-writenone ""a b.exp"" " & Path.Combine("sub", "c.exp") & " " & e & " " & d, opts.CommandLine())
         opts.working_dir = other
-        Assert.Equal("-writenone """ & a & """ """ & c & """ d.exp", opts.CommandLine())
+        Assert.Equal("-writenone """ & a & """ """ & c & """ " & e & " d.exp", opts.CommandLine())
     End Sub
 End Class
 
@@ -123,6 +124,41 @@ Public Class ExpFrontMainForm
             Assert.True(f.chkShtolo.Checked)
             Assert.Equal("long", f.txtShtoloFile.Text)
             Assert.Equal("Compile EXPRESS, generate short-to-longform, use ""long"" as the base filename", f.lblDesc.Text)
+        End Using
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(UserSettings.KeyName())
+    End Sub
+
+    ' Clicking into the empty file box and out again leaves no file, so Start asks for one (the
+    ' Open dialog, cancelled here, runs nothing); a name typed into the box is taken.
+    <Fact>
+    Public Sub StartAsksForFilesAfterTheEmptyBoxWasVisitedAndTakesATypedName()
+        UserSettings.ProgramName = "expfrontgui.Tests" & Guid.NewGuid().ToString("N")
+        Dim a As String = TestUtil.WriteFile(TestUtil.NewFolder(), "a.exp", TestUtil.SampleExpress)
+        Using f As New Main(), cancel As New Timer() With {.Interval = 300}
+            Dim asked As Boolean = False
+            AddHandler cancel.Tick, Sub()
+                                        For Each w As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                            If w IsNot f Then asked = True : w.Close()
+                                        Next
+                                    End Sub
+            f.Show()
+            f.btnClear.PerformClick()
+            f.txtFile.Focus() : Application.DoEvents()
+            f.btnStart.Focus() : Application.DoEvents()
+            cancel.Start()
+            f.btnStart.PerformClick()
+            cancel.Stop()
+            Assert.True(asked)
+            Assert.Equal("", f.procwin.Text)
+            Assert.Equal(expfrontgui.My.Resources.FilePrompt, f.txtFile.Text)
+
+            f.txtFile.Focus()
+            f.txtFile.Text = a
+            f.txtFile.Modified = True
+            f.btnStart.Focus() : Application.DoEvents()
+            f.btnStart.PerformClick()
+            TestUtil.PumpUntil(Function() f.RunState = FrontEnd.RunStateEnum.Idle)
+            Assert.Contains("-writenone a.exp", f.procwin.Text)
         End Using
         Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree(UserSettings.KeyName())
     End Sub

@@ -72,13 +72,13 @@ Public Class ExpgUpdateCommandLines
     Public Sub LayoutTakesANewTempAndInputsBesideTheFirstRelativeMigrateNamesBoth()
         Dim opts As New ProcessOptions()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "schemas")
-        opts.SetMultiInputExp(New String() {Path.Combine(dir, "a.exp"), Path.Combine(dir, "b c.exp"), "/other/d.exp"})
+        opts.SetMultiInputExp(New String() {Path.Combine(dir, "a.exp"), Path.Combine(dir, "b c.exp"), "/other/d.exp", dir & "2/e.exp"})
         opts.input_expg = "/my diagrams/model.exg"
         opts.do_verbose = True
 
         Dim layout As String = opts.LayoutCommandLine()
         Dim temp As String = opts.TempFileName
-        Assert.Equal("-verbose -f " & temp & " a.exp ""b c.exp"" /other/d.exp", layout)
+        Assert.Equal("-verbose -f " & temp & " a.exp ""b c.exp"" /other/d.exp " & dir & "2/e.exp", layout)
         Assert.Equal(Path.GetTempPath(), Path.GetDirectoryName(temp) & Path.DirectorySeparatorChar)
         Assert.Equal(".exg", Path.GetExtension(temp))
         Assert.Equal(dir, opts.GetWorkingDirFromInputFile())
