@@ -38,6 +38,30 @@ Public Class ExpFrontJob
     End Sub
 End Class
 
+Public Class ExpFrontDictionary
+    ' The dictionary options reach the compiler: every precompiled schema but the excepted one is
+    ' written, and -rose keeps the data dictionary that is already there.
+    <Fact>
+    Public Sub WritesAllPrecompiledSchemasButTheExceptedAndKeepsTheDictionary()
+        Dim dir As String = TestUtil.NewFolder()
+        Dim a As String = TestUtil.WriteFile(dir, "a.exp", TestUtil.SampleExpress & "SCHEMA other; ENTITY a; END_ENTITY; END_SCHEMA;")
+        TestUtil.WriteFile(dir, "demo.rose", "old")
+        Dim opts As New ProcessOptions()
+        opts.input_file = a
+        opts.gen_dict = True
+        opts.do_expx_supress = True
+        opts.txt_expx_supress = "other"
+
+        Dim win As ProcessText = TestUtil.RunToEnd(New ProcessText(), opts.execname, opts.CommandLine(), dir)
+
+        Assert.Contains("-rose -writeall -nowrite other a.exp", win.Text)
+        Assert.True(File.Exists(Path.Combine(dir, "demo_EXPX.rose")))
+        Assert.False(File.Exists(Path.Combine(dir, "other_EXPX.rose")))
+        Assert.Contains("Precompiled schema other not written", win.Text)
+        Assert.Equal("old", File.ReadAllText(Path.Combine(dir, "demo.rose")))
+    End Sub
+End Class
+
 Public Class ExpFrontCommandLine
     <Fact>
     Public Sub DefaultsAreLeftOutButWriteNoneIsAlwaysPassed()
