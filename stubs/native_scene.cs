@@ -1,11 +1,11 @@
 // Stand-in for the native 3D scene library and its window that GeomView (011_stepctl) calls
 // through Module1, with its types SGRoot (a scene) and HWND__ (the window); compiled into stepctl.
-// A design's scene places its shape representations through shape_representation_relationships,
-// starting from each shape that no relation places; a shape's product definitions and a
-// relation's assembly occurrence (through context_dependent_shape_representation) belong to the
-// scene too. The scene keeps each instance's visibility, colour and transparency. The window
-// paints each placement whose instances are all visible as a box labelled with its shape, in the
-// shape's colour, hatched when transparent, and writes its zoom and mouse mode; a drag pans or
+// A design's scene places its shape representations through shape_representation_relationships
+// (rep_2 places rep_1), starting from each shape that no relation places; a shape's product
+// definitions and a relation's assembly occurrence (through context_dependent_shape_representation)
+// belong to the scene too. The scene keeps each instance's visibility, colour and transparency. The
+// window paints each placement whose instances are all visible as a box labelled with its shape, in
+// the shape's colour, hatched when transparent, and writes its zoom and mouse mode; a drag pans or
 // turns the view, and gl_control_pick reports the shape painted under a point.
 using System;
 using System.Collections.Generic;
@@ -71,7 +71,7 @@ public static unsafe partial class Module1
     foreach (Inst x in d.Extent("shape_representation")) sc.shapes.Add(x.id);
     foreach (Inst x in d.Extent("shape_representation_relationship"))
       {
-        uint a = Ref(d, x.id, "rep_1"), b = Ref(d, x.id, "rep_2");
+        uint a = Ref(d, x.id, "rep_2"), b = Ref(d, x.id, "rep_1");
         Add(sc.kids, a, new[] { x.id, b });
         sc.shapes.UnionWith(new[] { a, b });
         placed.Add(b);

@@ -1,8 +1,9 @@
 // Stand-in for the native STEP data library that GeomView (011_stepctl) calls through Module1,
 // with its types RoseDesign and RoseObject; compiled into stepctl. A plain Part 21 reader: a
 // design keeps its instances by id with their type names, the header's schema name and the
-// instances of each type; the attributes of the product-structure types (table Atts) are read
-// by name, as a string or as the instance they refer to.
+// instances of each type; a complex instance is an instance of each of its parts. The attributes
+// of the product-structure types (table Atts) are read by name, each part's by that part's names,
+// as a string or as the instance they refer to.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -16,7 +17,7 @@ public struct RoseObject { public int design; public uint id; }
 
 public static unsafe partial class Module1
 {
-  // Attribute names in file order; shape_representation_relationship's rep_1 is the parent.
+  // Attribute names in file order.
   static readonly Dictionary<string, string[]> Atts = new Dictionary<string, string[]>
   {
     { "product", new[] { "id", "name", "description", "frame_of_reference" } },
@@ -27,11 +28,13 @@ public static unsafe partial class Module1
     { "product_definition_shape", new[] { "name", "description", "definition" } },
     { "shape_definition_representation", new[] { "definition", "used_representation" } },
     { "shape_representation", new[] { "name", "items", "context_of_items" } },
+    { "representation_relationship", new[] { "name", "description", "rep_1", "rep_2" } },
     { "shape_representation_relationship", new[] { "name", "description", "rep_1", "rep_2" } },
     { "context_dependent_shape_representation", new[] { "representation_relation", "represented_product_relation" } },
   };
 
-  internal class Inst { public uint id; public string type; public List<object> args; public RoseObject* ptr; }
+  // parts: each type's values, one type for a simple instance.
+  internal class Inst { public uint id; public string type; public Dictionary<string, List<object>> parts; public RoseObject* ptr; }
 
   internal class Design
   {
@@ -63,15 +66,19 @@ public static unsafe partial class Module1
 
   static Inst I(RoseObject* o) { return Designs[o->design].objs[o->id]; }
 
-  // The value of a named attribute; for a list, its element i. Null where the type has no
-  // such attribute.
+  // The value of a named attribute, from the first part that has it; for a list, its element i.
+  // Null where no part has such an attribute.
   static object Att(Inst x, string att, int i)
   {
-    string[] names;
-    int n = Atts.TryGetValue(x.type, out names) ? Array.IndexOf(names, att) : -1;
-    if (n < 0 || n >= x.args.Count) return null;
-    List<object> list = x.args[n] as List<object>;
-    return list == null ? x.args[n] : i < list.Count ? list[i] : null;
+    foreach (KeyValuePair<string, List<object>> part in x.parts)
+      {
+        string[] names;
+        int n = Atts.TryGetValue(part.Key, out names) ? Array.IndexOf(names, att) : -1;
+        if (n < 0 || n >= part.Value.Count) continue;
+        List<object> list = part.Value[n] as List<object>;
+        return list == null ? part.Value[n] : i < list.Count ? list[i] : null;
+      }
+    return null;
   }
 
   // The id an attribute refers to, 0 for none.
@@ -100,8 +107,11 @@ public static unsafe partial class Module1
             x.ptr->design = Designs.Count;
             x.ptr->id = x.id;
             d.objs[x.id] = x;
-            if (!d.extents.ContainsKey(x.type)) d.extents[x.type] = new List<Inst>();
-            d.extents[x.type].Add(x);
+            foreach (string t in x.parts.Keys)
+              {
+                if (!d.extents.ContainsKey(t)) d.extents[t] = new List<Inst>();
+                d.extents[t].Add(x);
+              }
           }
       }
     catch (SystemException)
@@ -155,8 +165,9 @@ public static unsafe partial class Module1
   }
 
   // Reads the DATA section: "#id=TYPE(...);" and complex "#id=(A(...)B(...));" records, whose
-  // type is the lower-case name (names joined by a blank for a complex one). Values: a string,
-  // a reference (uint), a list; others (numbers, enumerations, $, *) are kept as null.
+  // type is the lower-case name (names joined by a blank for a complex one), each part with its
+  // own values. Values: a string, a reference (uint), a list; others (numbers, enumerations, $,
+  // *) are kept as null.
   class Reader
   {
     readonly string s;
@@ -194,24 +205,18 @@ public static unsafe partial class Module1
     public Inst Next()
     {
       if (!Eat('#')) return null;
-      Inst x = new Inst { id = uint.Parse(Name()), args = new List<object>() };
+      Inst x = new Inst { id = uint.Parse(Name()), parts = new Dictionary<string, List<object>>() };
       Expect('=');
-      if (Eat('('))
-        {
-          List<string> names = new List<string>();
-          while (!Eat(')'))
-            {
-              names.Add(Name().ToLowerInvariant());
-              x.args.AddRange(List());
-            }
-          x.type = string.Join(" ", names);
-        }
-      else
+      bool complex = Eat('(');
+      List<string> names = new List<string>();
+      do
         {
           Peek();
-          x.type = Name().ToLowerInvariant();
-          x.args = List();
+          names.Add(Name().ToLowerInvariant());
+          x.parts[names[names.Count - 1]] = List();
         }
+      while (complex && !Eat(')'));
+      x.type = string.Join(" ", names);
       Expect(';');
       return x;
     }

@@ -43,6 +43,7 @@ namespace stepctl
         // set; the designer ignores writes.
         if(!DesignMode)
           Module1.set_gl_control_mouse_l(glwin, (int) value);
+        mouse_mode = value;
       }
     }
 
@@ -220,6 +221,7 @@ namespace stepctl
         {
           glwin = Module1.gl_control_create((HWND__*) Handle.ToPointer());
           Control.FromHandle((IntPtr) glwin).MouseClick += GlClick;
+          MouseMode = mouse_mode;
         }
       Module1.gl_control_set_scene(glwin, gl);
       return true;
@@ -313,18 +315,20 @@ namespace stepctl
     public List<long> GetShapeRoots()
     {
       List<long> held = Extent("shape_definition_representation").ConvertAll(id => GetRefID(id, "used_representation"));
-      held.AddRange(Extent("shape_representation_relationship").ConvertAll(id => GetRefID(id, "rep_2")));
+      held.AddRange(Extent("shape_representation_relationship").ConvertAll(id => GetRefID(id, "rep_1")));
       return Extent("shape_representation").FindAll(id => !held.Contains(id));
     }
 
+    // The relations whose rep_2 is shape_id: as CAD programs write placements, rep_1 is the
+    // component's shape and rep_2 the assembly's.
     public List<long> GetShapeRels(long shape_id)
     {
-      return GetUsers("shape_representation_relationship", "rep_1", shape_id);
+      return GetUsers("shape_representation_relationship", "rep_2", shape_id);
     }
 
     public long GetRelChildShape(long rel_id)
     {
-      return GetRefID(rel_id, "rep_2");
+      return GetRefID(rel_id, "rep_1");
     }
 
     // The occurrence that a shape relation places: the definition of the product_definition_shape
@@ -411,6 +415,8 @@ namespace stepctl
 
     unsafe RoseDesign* design;
     unsafe HWND__* glwin;
+    // The mode last set, for the window made after it.
+    MouseModeValue mouse_mode = MouseModeValue.Rotate;
     unsafe SGRoot* gl;
 
     /// <summary>

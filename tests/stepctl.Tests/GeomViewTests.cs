@@ -101,12 +101,14 @@ public class GeomViewTests : IDisposable
   }
 
   // Shapes, relations, the products that own shapes and the occurrences relations place are in
-  // the scene; each is shown, hidden and coloured on its own, and a pick reports what is painted.
+  // the scene; each is shown, hidden and coloured on its own, and a pick reports what is painted,
+  // in the mouse mode set before the file was open.
   [Fact]
   public void SceneKeepsVisibilityAndColourAndPicksWhatIsPainted()
   {
+    view.MouseMode = GeomView.MouseModeValue.PickSolid;
     Assert.True(Open(Assembly));
-    foreach (long id in new long[] { 3, 12, 30, 50, 51, 70, 74 }) Assert.True(view.IsSceneGraph(id));
+    foreach (long id in new long[] { 3, 12, 30, 50, 51, 70, 71, 74 }) Assert.True(view.IsSceneGraph(id));
     Assert.False(view.IsSceneGraph(1));
     Assert.False(view.IsSceneGraph(2));
 
@@ -114,7 +116,6 @@ public class GeomViewTests : IDisposable
     Control win = view.Controls[0];
     List<long> picked = new List<long>();
     view.PickShape += (eid, x, y, z) => picked.Add(eid);
-    view.MouseMode = GeomView.MouseModeValue.PickSolid;
 
     view.ColorInstance(53, Color.Red.ToArgb());
     Point at = Find(win, Color.Red).Value;
