@@ -7,11 +7,11 @@
 ''' </summary>
 Module BindingFollow
     Public Sub Follow(ByVal root As Control)
+        Dim box As TextBoxBase = TryCast(root, TextBoxBase)
         For Each b As Binding In root.DataBindings
             Dim bound As Binding = b
             Dim src As System.ComponentModel.INotifyPropertyChanged = TryCast(b.DataSource, System.ComponentModel.INotifyPropertyChanged)
             If src Is Nothing Then Continue For
-            Dim box As TextBoxBase = TryCast(root, TextBoxBase)
             If box IsNot Nothing Then
                 b.DataSourceUpdateMode = DataSourceUpdateMode.Never
                 AddHandler box.Validating, Sub()
