@@ -132,6 +132,7 @@ Public Class DlgCheckOptions
             Me.Refresh()
             txtIgnoreFile.Text = browse.FileName
         End If
+        browse.Dispose()
 
     End Sub
 End Class

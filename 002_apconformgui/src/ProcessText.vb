@@ -35,6 +35,8 @@ Public Class ProcessText : Inherits RichTextBox
     End Property
 
     Public Sub RunCommand(ByVal cmdline As String, ByVal args As String, Optional ByVal working_dir As String = Nothing)
+        ' The previous run's process is released before a new one takes its place.
+        If cmdproc IsNot Nothing Then cmdproc.Dispose()
         cmdproc = New Process
         cmdproc.StartInfo.FileName = cmdline
         cmdproc.StartInfo.Arguments = args
@@ -155,6 +157,8 @@ Public Class ProcessText : Inherits RichTextBox
 
     Public Event ProcessOutputFinished(ByVal sender As Object)
     Public Overridable Sub FinishOutput()
+        ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+        cmdproc.WaitForExit()
         If Me.batch_stderr_sb.Length > 0 Then
             ' Moving the caret to the end before setting SelectionColor makes only the appended
             ' text red. The colour is reset afterwards.

@@ -115,7 +115,8 @@ L0:
         bUpdating = False
 
         Main.DoDefaultCursor()
-        Main.DoStatus(Nothing)
+        ' An error that cut the reload short is reported instead of clearing the status.
+        Main.DoStatus(If(Err.Number = 0, Nothing, "Could not refresh the product tree: " & Err.Description))
     End Sub
 
     Public Sub RefreshVisibility()

@@ -159,7 +159,7 @@ Module UserSettings
         If w < (frm.Width * 0.25) Then w = frm.Width
         If h < (frm.Height * 0.25) Then h = frm.Height
         If BeNice Then
-            frm.StartPosition = FormStartPosition.CenterParent
+            frm.StartPosition = FormStartPosition.CenterScreen
         Else
             frm.StartPosition = FormStartPosition.Manual
             frm.SetDesktopBounds(x, y, w, h)
@@ -301,7 +301,7 @@ Module UserSettings
             ' DefaultExt comes from the first listed format. Later formats only add filter
             ' entries.
             If i = 0 Then
-                dlg.Title = String.Format("Open {0} File", name)
+                dlg.Title = String.Format("Save {0} File", name)
                 dlg.DefaultExt = dflt
             End If
         Next
@@ -309,7 +309,7 @@ Module UserSettings
         filter &= GetFilter(FileType.any, name, dflt)
         dlg.Filter = filter
         If fmts.Length = 0 Then
-            dlg.Title = String.Format("Open {0} File", name)
+            dlg.Title = String.Format("Save {0} File", name)
             dlg.DefaultExt = dflt
         End If
 
@@ -343,12 +343,12 @@ Module UserSettings
     End Function
 
     ''' <summary>
-    ''' removes all characters other than letters and underscores from an entity name
+    ''' removes all characters other than letters, digits and underscores from an entity name
     ''' </summary>
     Public Function CleanEntityName(ByVal fn As String) As String
         If sanitize_entity Is Nothing Then
-            ' Digits are removed as well, so "IFC_WALL2" becomes "IFC_WALL".
-            sanitize_entity = New Regex("[^a-zA-Z_]")
+            ' Digits stay, so "IFC_WALL2" is kept as it is.
+            sanitize_entity = New Regex("[^a-zA-Z0-9_]")
         End If
         If String.IsNullOrEmpty(fn) Then Return String.Empty
         Return sanitize_entity.Replace(fn, String.Empty).Trim
@@ -393,6 +393,8 @@ Module UserSettings
         End If
         ' The text is centred vertically: for bounds 20 high and text 14 high it starts 3 pixels
         ' below the top.
-        e.Graphics.DrawString(e.Node.Text, font, New SolidBrush(forecolor), e.Bounds.Left, CInt(e.Bounds.Top + (e.Bounds.Height - size.Height) / 2))
+        Using brush As New SolidBrush(forecolor)
+            e.Graphics.DrawString(e.Node.Text, font, brush, e.Bounds.Left, CInt(e.Bounds.Top + (e.Bounds.Height - size.Height) / 2))
+        End Using
     End Sub
 End Module

@@ -155,8 +155,9 @@ Public Class ProcessOptions
         ' -o output directory
         If Not String.IsNullOrEmpty(output_dir) AndAlso output_dir <> "java_classes" Then
             Dim s As String = output_dir
-            ' A relative output folder is resolved against the first input file's folder.
-            If Not IO.Path.IsPathRooted(output_dir) Then s = IO.Path.Combine(GetWorkingDirFromInputFile(), output_dir)
+            ' A relative output folder is resolved against the first input file's folder; with no
+            ' input file it is passed as it is.
+            If Not IO.Path.IsPathRooted(output_dir) Then s = IO.Path.Combine(If(GetWorkingDirFromInputFile(), String.Empty), output_dir)
             arglist.Add("-o " & UserSettings.QuotePath(s))
         End If
 

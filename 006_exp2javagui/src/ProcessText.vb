@@ -79,6 +79,8 @@ Public Class ProcessText
 
     Public Sub RunCommand(ByVal cmdline As String, ByVal args As String, Optional ByVal working_dir As String = Nothing)
 
+        ' The previous run's process is released before a new one takes its place.
+        If cmdproc IsNot Nothing Then cmdproc.Dispose()
         cmdproc = New System.Diagnostics.Process
         cmdproc.StartInfo.FileName = cmdline
         cmdproc.StartInfo.Arguments = args
@@ -201,6 +203,8 @@ Public Class ProcessText
     End Sub
 
     Public Overridable Sub FinishOutput()
+        ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+        cmdproc.WaitForExit()
         ' show stderr output in red, if any
         If batch_stderr_sb.Length > 0 Then
             ' Putting the caret at the end first makes the red color apply to the appended error

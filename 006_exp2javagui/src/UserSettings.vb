@@ -134,7 +134,7 @@ Module UserSettings
         If Width < (frm.Width * 0.25) Then Width = frm.Width
         If Height < (frm.Height * 0.25) Then Height = frm.Height
         If ssx Then
-            frm.StartPosition = FormStartPosition.CenterParent
+            frm.StartPosition = FormStartPosition.CenterScreen
         Else
             frm.StartPosition = FormStartPosition.Manual
             frm.SetDesktopBounds(X, Y, Width, Height)
@@ -241,13 +241,13 @@ Module UserSettings
             If i > 0 Then s += "|"
             s += GetFilter(fmts(i), t1, t2)
             ' In a single-line If, both statements after Then depend on the condition.
-            If i = 0 Then dlg.Title = String.Format("Open {0} File", t1) : dlg.DefaultExt = t2
+            If i = 0 Then dlg.Title = String.Format("Save {0} File", t1) : dlg.DefaultExt = t2
         Next
         ' add common filters
         If fmts.Length > 0 Then s += "|"
         s += GetFilter(FileType.any, t1, t2)
         dlg.Filter = s
-        If fmts.Length = 0 Then dlg.Title = String.Format("Open {0} File", t1) : dlg.DefaultExt = t2
+        If fmts.Length = 0 Then dlg.Title = String.Format("Save {0} File", t1) : dlg.DefaultExt = t2
     End Sub
 
     ''' <summary>
@@ -274,10 +274,10 @@ Module UserSettings
         Return sanitize_path.Replace(fn, String.Empty).Trim
     End Function
     Public Function CleanEntityName(ByVal fn As String) As String
-        If sanitize_entity Is Nothing Then sanitize_entity = New Regex("[^a-zA-Z_]")
+        If sanitize_entity Is Nothing Then sanitize_entity = New Regex("[^a-zA-Z0-9_]")
         If String.IsNullOrEmpty(fn) Then Return String.Empty
-        ' Everything but ASCII letters and underscore is removed, digits included, so my_entity2
-        ' becomes my_entity.
+        ' Everything but ASCII letters, digits and underscore is removed, so my_entity2 is kept
+        ' as it is.
         Return sanitize_entity.Replace(fn, String.Empty).Trim
     End Function
     Public Function QuotePath(ByVal fn As String) As String

@@ -57,6 +57,8 @@ Public Class ProcessText : Inherits System.Windows.Forms.RichTextBox
     ' clear all of the text before starting.
     Public Sub RunCommand(ByVal cmdline As String, ByVal args As String, Optional ByVal working_dir As String = Nothing)
 
+        ' The previous run's process is released before a new one takes its place.
+        If cmdproc IsNot Nothing Then cmdproc.Dispose()
         cmdproc = New System.Diagnostics.Process
         cmdproc.StartInfo.FileName = cmdline
         cmdproc.StartInfo.Arguments = args
@@ -188,6 +190,8 @@ Public Class ProcessText : Inherits System.Windows.Forms.RichTextBox
     ' When output has completed, we need to finish up and add
     ' anything that we need to before letting the control go
     Public Overridable Sub FinishOutput()
+        ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+        cmdproc.WaitForExit()
         ' Any error text is accumulated and then printed in Red.
         If batch_stderr_sb.Length > 0 Then
             ' Moving the caret to the end first makes the red colour apply to the appended text;

@@ -315,7 +315,7 @@ Public Class Main
             ' For example, "part.STEP" gives ".step", which selects STEP to IGES. An unknown
             ' extension such as ".txt" leaves the direction as it was.
             Case ".stp", ".step" : defdir = ProcessOptions.DirectionEnum.ToIGES
-            Case ".igs" : defdir = ProcessOptions.DirectionEnum.ToSTEP
+            Case ".igs", ".iges" : defdir = ProcessOptions.DirectionEnum.ToSTEP
             Case Else : defdir = opts.do_convert
         End Select
 

@@ -82,6 +82,8 @@ Inherits RichTextBox
     End Property
 
     Public Sub RunCommand(ByVal cmdline As String, ByVal args As String, Optional ByVal working_dir As String = Nothing)
+        ' The previous run's process is released before a new one takes its place.
+        If cmdproc IsNot Nothing Then cmdproc.Dispose()
         cmdproc = New Process()
         cmdproc.StartInfo.FileName = cmdline
         cmdproc.StartInfo.Arguments = args
@@ -208,6 +210,8 @@ Inherits RichTextBox
     End Sub
 
     Public Overridable Sub FinishOutput()
+        ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+        cmdproc.WaitForExit()
         If batch_stderr_sb.Length > 0 Then
             ' Moving the caret to the end before setting SelectionColor makes the appended stderr
             ' text red. The colour is restored afterwards.

@@ -186,7 +186,7 @@ Module UserSettings
 
         If want_center Then
             ' When centring, the stored size is not applied.
-            frm.StartPosition = Windows.Forms.FormStartPosition.CenterParent
+            frm.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
         Else
             frm.StartPosition = Windows.Forms.FormStartPosition.Manual
             frm.SetDesktopBounds(form_x, form_y, form_x2, form_y2)
@@ -356,7 +356,7 @@ Module UserSettings
             flt &= GetFilter(fmts(i), name, ext)
 
             If i = 0 Then
-                dlg.Title = String.Format("Open {0} File", name)
+                dlg.Title = String.Format("Save {0} File", name)
                 ' The default extension comes from the first format, for example ".stp" for stp.
                 dlg.DefaultExt = ext
             End If
@@ -368,7 +368,7 @@ Module UserSettings
         dlg.Filter = flt
 
         If fmts.Length() = 0 Then
-            dlg.Title = String.Format("Open {0} File", name)
+            dlg.Title = String.Format("Save {0} File", name)
             ' With no formats, ext here is ".txt" from the all-files entry.
             dlg.DefaultExt = ext
         End If
@@ -403,9 +403,9 @@ Module UserSettings
     End Function
     Public Function CleanEntityName(fn As String) As String
         If (sanitize_entity Is Nothing) Then
-            ' Only ASCII letters and underscore survive, so digits are removed too: "Part_2b"
-            ' becomes "Part_b".
-            sanitize_entity = New Regex("[^a-zA-Z_]")
+            ' Only ASCII letters, digits and underscore survive, so "Part_2b" is kept as it
+            ' is.
+            sanitize_entity = New Regex("[^a-zA-Z0-9_]")
         End If
         If String.IsNullOrEmpty(fn) Then Return String.Empty
         Return sanitize_entity.Replace(fn, String.Empty).Trim()

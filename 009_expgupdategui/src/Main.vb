@@ -380,6 +380,11 @@ Public Class Main
     End Sub
 
     Private Sub procwin_ProcessOutputFinished(ByVal sender As Object) Handles procwin.ProcessOutputFinished
+        ' A run the user stopped ends here: the next stage would act on what the killed program left.
+        If RunState = RunStateEnum.Stopping Then
+            RunState = RunStateEnum.Idle
+            Return
+        End If
         Me.DoNextEXPGUpdateStage()
     End Sub
 
@@ -459,6 +464,8 @@ Public Class Main
     End Sub
 
     Private Sub OnOpenMru(ByVal number As Integer, ByVal filename As String)
+        ' The inputs stay as they are while a run is in progress, as EnableOptions locks the others.
+        If RunState <> RunStateEnum.Idle Then Return
         Me.Refresh()
         opts.input_expg = filename
         btnStart.Select()
@@ -525,6 +532,8 @@ Public Class Main
 
     Private Sub File_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         Dim filenames As String()
+        ' The inputs stay as they are while a run is in progress, as EnableOptions locks the others.
+        If RunState <> RunStateEnum.Idle Then Return
         If e.Data.GetDataPresent(DataFormats.FileDrop, False) = True Then
             filenames = CType(e.Data.GetData(DataFormats.FileDrop), String())
 

@@ -75,6 +75,8 @@ Public Class ProcessText : Inherits RichTextBox
     ''' False, no run-change event is raised.
     ''' </summary>
     Public Sub RunCommand(ByVal cmdline As String, ByVal args As String, Optional ByVal working_dir As String = Nothing)
+        ' The previous run's process is released before a new one takes its place.
+        If cmdproc IsNot Nothing Then cmdproc.Dispose()
         cmdproc = New Process
         cmdproc.StartInfo.FileName = cmdline
         cmdproc.StartInfo.Arguments = args
@@ -204,6 +206,8 @@ Public Class ProcessText : Inherits RichTextBox
     ''' ExitTime requires that the process has exited.
     ''' </summary>
     Public Overridable Sub FinishOutput()
+        ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+        cmdproc.WaitForExit()
         If batch_stderr_sb.Length > 0 Then
             ' Moving the caret to the end makes the red colour apply to the appended text.
             Me.SelectionStart = Me.Text.Length

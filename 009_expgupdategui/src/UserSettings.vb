@@ -200,7 +200,7 @@ Module UserSettings
         If NewHeight < (frm.Height * 0.25) Then NewHeight = frm.Height
 
         If visible Then
-            frm.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+            frm.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Else
             frm.StartPosition = System.Windows.Forms.FormStartPosition.Manual
             frm.SetDesktopBounds(NewX, NewY, NewWidth, NewHeight)
@@ -369,7 +369,7 @@ Module UserSettings
             End If
             dlgfilter &= GetFilter(fmts(I), filetype, ext)
             If I = 0 Then
-                dlg.Title = String.Format("Open {0} File", filetype)
+                dlg.Title = String.Format("Save {0} File", filetype)
                 ' The save dialog's default extension also comes from the first format.
                 dlg.DefaultExt = ext
             End If
@@ -382,7 +382,7 @@ Module UserSettings
         dlg.Filter = dlgfilter
 
         If fmts.Length = 0 Then
-            dlg.Title = String.Format("Open {0} File", filetype)
+            dlg.Title = String.Format("Save {0} File", filetype)
             dlg.DefaultExt = ext
         End If
     End Sub
@@ -419,9 +419,9 @@ Module UserSettings
 
     Public Function CleanEntityName(ByVal fn As String) As String
         If sanitize_entity Is Nothing Then
-            ' Keeps only ASCII letters and underscores, so digits are dropped too, e.g. my_entity2
-            ' becomes my_entity.
-            sanitize_entity = New Regex("[^a-zA-Z_]")
+            ' Keeps only ASCII letters, digits and underscores, e.g. my_entity2 is kept as it
+            ' is.
+            sanitize_entity = New Regex("[^a-zA-Z0-9_]")
         End If
         If String.IsNullOrEmpty(fn) Then Return String.Empty
         Return sanitize_entity.Replace(fn, String.Empty).Trim

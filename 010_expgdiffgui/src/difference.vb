@@ -242,6 +242,8 @@ Public Class ProcessText
   ''' </summary>
   Public Sub RunCommand(cmdline As String, args As String, Optional working_dir As String = Nothing)
 
+    ' The previous run's process is released before a new one takes its place.
+    If cmdproc IsNot Nothing Then cmdproc.Dispose()
     cmdproc = New Process()
     cmdproc.StartInfo.FileName = cmdline
     cmdproc.StartInfo.Arguments = args
@@ -377,6 +379,8 @@ Public Class ProcessText
   End Sub
 
   Public Overridable Sub FinishOutput()
+    ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+    cmdproc.WaitForExit()
     If batch_stderr_sb.Length > 0 Then
       ' Moving the caret to the end makes the red selection colour apply only to the text appended
       ' next. ForeColor is restored afterwards.
@@ -601,7 +605,7 @@ Module UserSettings
     If height < frm.Height * 0.25 Then height = frm.Height
 
     If visible Then
-      frm.StartPosition = FormStartPosition.CenterParent
+      frm.StartPosition = FormStartPosition.CenterScreen
     Else
       frm.StartPosition = FormStartPosition.Manual
       frm.SetDesktopBounds(x, y, width, height)
@@ -758,7 +762,7 @@ Module UserSettings
       If ff > 0 Then filters += "|"
       filters += GetFilter(fmts(ff), name, dflt)
       If ff = 0 Then
-        dlg.Title = String.Format("Open {0} File", name)
+        dlg.Title = String.Format("Save {0} File", name)
         ' Only the first format supplies the default extension.
         dlg.DefaultExt = dflt
       End If
@@ -768,7 +772,7 @@ Module UserSettings
 
     dlg.Filter = filters
     If fmts.Length = 0 Then
-      dlg.Title = String.Format("Open {0} File", name)
+      dlg.Title = String.Format("Save {0} File", name)
       dlg.DefaultExt = dflt
     End If
   End Sub
@@ -805,10 +809,10 @@ Module UserSettings
 
   Dim sanitize_entity As Regex
   Public Function CleanEntityName(fn As String) As String
-    'This removes all non-characters that are out of a strict letters and underscore format
+    'This removes all non-characters that are out of a strict letters, digits and underscore format
     If sanitize_entity Is Nothing Then
-      ' Digits are stripped as well, for example "my_entity2" becomes "my_entity".
-      sanitize_entity = New Regex("[^a-zA-Z_]")
+      ' Digits stay, for example "my_entity2" is kept as it is.
+      sanitize_entity = New Regex("[^a-zA-Z0-9_]")
     End If
     If String.IsNullOrEmpty(fn) Then Return String.Empty
     Return sanitize_entity.Replace(fn, String.Empty).Trim()

@@ -125,10 +125,12 @@ Public Class DlgOptions
         chkDiagonals.Checked = opts.do_diagonals
         chkLandscape.Checked = opts.do_landscape
         ' Selecting the page fires SetPageDims, which loads the standard size. The saved custom
-        ' width and height are loaded after it.
+        ' width and height are loaded after it, for Custom only.
         cbPage.SelectedIndex = cbPage.Items.IndexOf(opts.pg_size)
-        BoundWidth = opts.pg_custwid
-        BoundHeight = opts.pg_custht
+        If opts.pg_size = "Custom" Then
+            BoundWidth = opts.pg_custwid
+            BoundHeight = opts.pg_custht
+        End If
         If opts.pg_font IsNot Nothing Then
             UpdateFont(opts.pg_font)
         Else

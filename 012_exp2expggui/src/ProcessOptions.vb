@@ -309,8 +309,9 @@ Public Class ProcessOptions
         If do_diagonals Then cmdopt.Add("-diagonals")
         If do_landscape Then cmdopt.Add("-landscape")
         If pg_size = "Custom" Then
-            cmdopt.Add(String.Format("-pagewidth {0}", pg_custwid))
-            cmdopt.Add(String.Format("-pageheight {0}", pg_custht))
+            ' Numbers are written with a decimal point whatever the user's culture.
+            cmdopt.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "-pagewidth {0}", pg_custwid))
+            cmdopt.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "-pageheight {0}", pg_custht))
         ElseIf pg_size <> "A" Then
             cmdopt.Add(String.Format("-pagesize {0}", pg_size))
         End If
@@ -328,9 +329,9 @@ Public Class ProcessOptions
             If f.Strikeout Then unstyle += "Strike"
             If String.IsNullOrEmpty(unstyle) Then unstyle = " "
 
-            cmdopt.Add(String.Format("-fontname ""|{0}|{1}|{2}|{3}|0|0""", _
+            cmdopt.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "-fontname ""|{0}|{1}|{2}|{3}|0|0""", _
                                      f.Name, f.SizeInPoints, style, unstyle))
-            cmdopt.Add(String.Format("-fontsize {0}", f.SizeInPoints))
+            cmdopt.Add(String.Format(Globalization.CultureInfo.InvariantCulture, "-fontsize {0}", f.SizeInPoints))
         End If
         If do_verbose Then cmdopt.Add("-v")
         If do_index Then cmdopt.Add("-index")

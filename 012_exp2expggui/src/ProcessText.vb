@@ -44,6 +44,8 @@ Public Class ProcessText
     End Property
     Public Sub RunCommand(ByVal cmdline As String, ByVal args As String, _
                           Optional ByVal working_dir As String = Nothing)
+        ' The previous run's process is released before a new one takes its place.
+        If cmdproc IsNot Nothing Then cmdproc.Dispose()
         cmdproc = New Process
         cmdproc.StartInfo.FileName = cmdline
         cmdproc.StartInfo.Arguments = args
@@ -148,6 +150,8 @@ Public Class ProcessText
         If done_stderr And done_stdout Then FinishOutput()
     End Sub
     Public Overridable Sub FinishOutput()
+        ' Both streams can end a moment before the process counts as exited; ExitTime needs the exit.
+        cmdproc.WaitForExit()
         If batch_stderr_sb.Length > 0 Then
             ' The caret is moved to the end so the red colour applies only to the appended error
             ' text.

@@ -62,12 +62,12 @@ Public Class ApConformCommandLine
     End Sub
 
     <Fact>
-    Public Sub TypeAndRuleKeepOnlyLettersAndUnderscores()
+    Public Sub TypeAndRuleKeepOnlyLettersDigitsAndUnderscores()
         Dim opts As New ProcessOptions()
-        opts.only_type = " Cartesian point2;"
+        opts.only_type = " axis2 placement_3d;"
         opts.only_rule = "max_2 len"
-        Assert.Equal("Cartesianpoint", opts.only_type)
-        Assert.Equal("max_len", opts.only_rule)
+        Assert.Equal("axis2placement_3d", opts.only_type)
+        Assert.Equal("max_2len", opts.only_rule)
     End Sub
 End Class
 

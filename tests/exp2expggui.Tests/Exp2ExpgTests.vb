@@ -79,7 +79,7 @@ Public Class Exp2ExpgCommandLine
     End Sub
 
     <Fact>
-    Public Sub PageSizeAIsLeftOutNamedSizesAndCustomSizesAreGiven()
+    Public Sub PageSizeAIsLeftOutNamedSizesAndCustomSizesAreGivenWithADecimalPoint()
         Dim opts As New ProcessOptions()
         opts.input_file = "/m/a.exp"
         opts.do_landscape = True
@@ -88,6 +88,15 @@ Public Class Exp2ExpgCommandLine
         Assert.Contains("-landscape -pagesize B a.exp", opts.CommandLine())
         opts.pg_size = "Custom"
         Assert.Contains("-pagewidth 7.5 -pageheight 10 a.exp", opts.CommandLine())
+
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            opts.pg_font = New Font("Arial", 10.5F)
+            Assert.Contains("-pagewidth 7.5 -pageheight 10 -fontname ""|" & opts.pg_font.Name & "|10.5| | |0|0"" -fontsize 10.5 a.exp", opts.CommandLine())
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class
 
@@ -112,6 +121,14 @@ Public Class Exp2ExpgDialog
         End Using
         Assert.Equal("A4", opts.pg_size)
         Assert.Equal(7.5, opts.pg_custwid)
+
+        ' Opened again, the saved standard size shows its own dimensions, not the custom ones.
+        Using dlg As New DlgOptions()
+            dlg.Show()
+            dlg.Initialize(opts)
+            Assert.Equal("7.27", dlg.txtWidth.Text)
+            Assert.Equal("10.69", dlg.txtHeight.Text)
+        End Using
     End Sub
 
     <Fact>

@@ -49,6 +49,8 @@ Public Class Exp2JavaCommandLine
 
         opts.output_dir = "out"
         Assert.Equal("-o " & Path.Combine(dir, "out") & " a.exp", opts.CommandLine())
+        opts.input_file = Nothing
+        Assert.Equal("-o out", opts.CommandLine())
     End Sub
 
     <Fact>

@@ -8,6 +8,17 @@ Public Class ExpgUpdateJob
         "ENTITY point; x, y, z : REAL; END_ENTITY;" & vbLf &
         "END_SCHEMA;" & vbLf
 
+    ' A timer that closes every window but f, such as the closing question.
+    Private Shared Function CloseOtherWindows(ByVal f As Main) As Timer
+        Dim answer As New Timer() With {.Interval = 200, .Enabled = True}
+        AddHandler answer.Tick, Sub()
+                                    For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If open IsNot f Then open.Close()
+                                    Next
+                                End Sub
+        Return answer
+    End Function
+
     ' Runs the update as Main joins it (files in the boxes, Start) and answers the closing
     ' "View Update EXPRESS-G?" question with No.
     Private Shared Function Run(ByVal diagram As String, ByVal express As String) As Main
@@ -18,12 +29,7 @@ Public Class ExpgUpdateJob
         f.txtFile.DataBindings(0).WriteValue()
         f.txtFile2.Text = express
         f.txtFile2.DataBindings(0).WriteValue()
-        Dim answer As New Timer() With {.Interval = 200, .Enabled = True}
-        AddHandler answer.Tick, Sub()
-                                    For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If open IsNot f Then open.Close()
-                                    Next
-                                End Sub
+        Dim answer As Timer = CloseOtherWindows(f)
         Dim finished As Integer = 0
         AddHandler f.procwin.ProcessOutputFinished, Sub(s) finished += 1
         f.btnStart.PerformClick()
@@ -64,6 +70,42 @@ Public Class ExpgUpdateJob
             Assert.DoesNotContain("expgfront", f.procwin.Text)
         End Using
         Assert.False(File.Exists(Path.Combine(dir, "model.bak")))
+    End Sub
+
+    ' While the layout program runs, neither a dropped diagram nor a recent file replaces the
+    ' input; Stop then ends the run there, with no migration and the diagram left as it was.
+    <Fact>
+    Public Sub InputsHoldDuringTheRunAndStopEndsItBeforeTheMigration()
+        Dim dir As String = TestUtil.NewFolder()
+        Dim diagram As String = TestUtil.WriteFile(dir, "model.exg", "EXPRESS-G diagram" & vbLf)
+        Dim other As String = TestUtil.WriteFile(dir, "other.exg", "EXPRESS-G diagram" & vbLf)
+        ' A layout program that writes its diagram and then runs until it is stopped.
+        Dim layout As String = TestUtil.WriteFile(dir, "layout", "#!/bin/sh" & vbLf &
+            "while [ ""$1"" != -f ]; do shift; done; echo diagram > ""$2""; echo laid out" & vbLf & "exec sleep 60" & vbLf)
+        Process.Start("chmod", "+x " & layout).WaitForExit()
+        Using f As New Main()
+            f.Show()
+            Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim opts As Object = GetType(Main).GetField("opts", flags).GetValue(f)
+            opts.layoutexecname = layout
+            opts.input_expg = diagram
+            opts.input_exp = TestUtil.WriteFile(dir, "new.exp", TestUtil.SampleExpress)
+            GetType(Main).GetField("MruMenu", flags).GetValue(f).AddFile(other)
+            Dim answer As Timer = CloseOtherWindows(f)
+            f.btnStart.PerformClick()
+            TestUtil.PumpUntil(Function() f.procwin.Text.Contains("laid out"))
+            f.mnu_file.DropDownItems.Cast(Of ToolStripItem).First(Function(it) it.ToolTipText = other).PerformClick()
+            Dim drop As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {other}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+            GetType(Control).GetMethod("OnDragDrop", flags).Invoke(f, New Object() {drop})
+            Assert.Equal(diagram, f.txtFile.Text)
+
+            f.btnStart.PerformClick()
+            TestUtil.PumpUntil(Function() f.RunState = Main.RunStateEnum.Idle)
+            answer.Dispose()
+            Assert.DoesNotContain("expgfront", f.procwin.Text)
+        End Using
+        Assert.False(File.Exists(Path.Combine(dir, "model.bak")))
+        Assert.Equal("EXPRESS-G diagram" & vbLf, File.ReadAllText(diagram))
     End Sub
 End Class
 

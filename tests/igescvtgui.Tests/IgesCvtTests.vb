@@ -70,6 +70,20 @@ Public Class IgesCvtCommandLine
         opts.input_file = ""
         Assert.Equal(igescvtgui.My.Resources.FileOtherPrompt, opts.input_file)
     End Sub
+
+    ' A cleared output folder is saved, so the old one does not come back at the next start.
+    <Fact>
+    Public Sub ClearedOutputFolderIsSavedCleared()
+        UserSettings.ProgramName = "igescvtgui.Tests" & Guid.NewGuid().ToString("N")
+        Dim opts As New ProcessOptions()
+        opts.output_dir = "/out"
+        opts.SaveUserSettings()
+        opts.output_dir = ""
+        opts.SaveUserSettings()
+        Dim loaded As New ProcessOptions()
+        loaded.LoadUserSettings()
+        Assert.Equal("", loaded.output_dir)
+    End Sub
 End Class
 
 Public Class IgesCvtMainForm
@@ -99,6 +113,8 @@ Public Class IgesCvtMainForm
 
             f.optToIGES.Checked = True
             Assert.Equal(igescvtgui.My.Resources.FileStepPrompt, f.txtFile.Text)
+            SetFile(f, "/data/part.iges")
+            Assert.True(f.optToSTEP.Checked)
 
             f.txtFolder.Text = "/out"
             f.txtFolder.DataBindings(0).WriteValue()
