@@ -1,4 +1,4 @@
-// Stand-in for the native 3D scene library and its window that GeomView (011_stepctl) calls
+// Stand-in for the native 3D scene library and its window that GeomView (src/stepctl) calls
 // through Module1, with its types SGRoot (a scene) and HWND__ (the window); compiled into stepctl.
 // A design's scene places its shape representations through shape_representation_relationships
 // (rep_2 places rep_1), starting from each shape that no relation places; a shape's product

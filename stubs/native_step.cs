@@ -1,4 +1,4 @@
-// Stand-in for the native STEP data library that GeomView (011_stepctl) calls through Module1,
+// Stand-in for the native STEP data library that GeomView (src/stepctl) calls through Module1,
 // with its types RoseDesign and RoseObject; compiled into stepctl. A plain Part 21 reader: a
 // design keeps its instances by id with their type names, the header's schema name and the
 // instances of each type; a complex instance is an instance of each of its parts. The attributes
