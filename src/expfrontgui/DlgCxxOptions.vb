@@ -85,10 +85,10 @@ Public Class DlgCxxOptions
     Private Sub UseDefaults_Click(sender As System.Object, e As System.EventArgs) Handles btnDefaults.Click
         ' Initialize replaces opts with the default instance, so the caller's object is saved and
         ' restored here. Defaults only fill the controls; nothing is stored until OK is pressed.
-        Dim x As ProcessOptions
-        x = opts
+        Dim orig_opts As ProcessOptions
+        orig_opts = opts
         Me.Initialize(New ProcessOptions)
-        opts = x
+        opts = orig_opts
     End Sub
 
     Private Sub EnableText_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles chkGenRose.CheckedChanged, chkOnlyEntities.CheckedChanged, chkOnlySchemas.CheckedChanged, chkPrefix.CheckedChanged
@@ -105,7 +105,7 @@ Public Class DlgCxxOptions
     Private Sub FileExt_Validating(sender As System.Object, e As CancelEventArgs) Handles txtCext.Validating, txtHext.Validating
         Dim t As TextBox
         Dim new_ext As String
-        Dim opts As ProcessOptions
+        Dim defaults As ProcessOptions
 
         t = DirectCast(sender, TextBox)
         new_ext = UserSettings.CleanFilename(t.Text)
@@ -114,14 +114,14 @@ Public Class DlgCxxOptions
         new_ext = new_ext.TrimStart("."c)
 
         If String.IsNullOrEmpty(new_ext) Then
-            ' This local shadows the field and is only read for defaults, so the caller's options
+            ' A fresh ProcessOptions is only read for its defaults, so the caller's options
             ' are never touched.
-            opts = New ProcessOptions
+            defaults = New ProcessOptions
             If t Is txtCext Then
-                new_ext = opts.ext_cfile
+                new_ext = defaults.ext_cfile
             End If
             If t Is txtHext Then
-                new_ext = opts.ext_hfile
+                new_ext = defaults.ext_hfile
             End If
         End If
 
@@ -133,14 +133,14 @@ Public Class DlgCxxOptions
     Private Sub ClassDir_Validating(sender As Object, e As CancelEventArgs) Handles txtOutdir.Validating
         Dim t As TextBox
         Dim new_path As String
-        Dim opts As ProcessOptions
+        Dim defaults As ProcessOptions
 
         t = DirectCast(sender, TextBox)
         new_path = UserSettings.CleanPath(t.Text)
 
         If String.IsNullOrEmpty(new_path) Then
-            opts = New ProcessOptions
-            new_path = opts.class_dir
+            defaults = New ProcessOptions
+            new_path = defaults.class_dir
         End If
 
         If Not new_path.Equals(t.Text) Then
