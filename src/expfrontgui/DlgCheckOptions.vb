@@ -11,7 +11,7 @@ Public Class DlgCheckOptions
 
         cbCheck.Items.Clear()
         ' Item order matters: the selected index is what is stored as check_level and what
-        ' cbLevel_SelectedIndexChanged switches on.
+        ' cbCheck_SelectedIndexChanged switches on.
         cbCheck.Items.Add("0 - Syntax checking")
         cbCheck.Items.Add("1 - Structure and reference checking")
         cbCheck.Items.Add("2 - Type checking")
@@ -27,27 +27,27 @@ Public Class DlgCheckOptions
 
     End Sub
 
-    Private Sub cbLevel_SelectedIndexChanged(ByVal sender As Object, _
+    Private Sub cbCheck_SelectedIndexChanged(ByVal sender As Object, _
                                             ByVal e As System.EventArgs) _
                                             Handles cbCheck.SelectedIndexChanged
         Select Case (cbCheck.SelectedIndex)
-            Case 0
+            Case ProcessOptions.CheckEnum.Level0
                 descCheck.Text = "Verify that the input conforms to the basic " & _
                     "EXPRESS language structure."
-            Case 1
+            Case ProcessOptions.CheckEnum.Level1
                 descCheck.Text = "Resolve all identifiers to definitions and " & _
                     "verify that the inheritance and definition graphs of " & _
                     "entities and types are acyclic."
-            Case 2
+            Case ProcessOptions.CheckEnum.Level2
                 descCheck.Text = "Check that the result of expressions are type compatibile and assignment compatibile."
-            Case 3
+            Case ProcessOptions.CheckEnum.Level3
                 descCheck.Text = "Check simple constraints on the values, such " & _
                     "as whether aggregate lower bounds are less than upper bounds."
-            Case 4
+            Case ProcessOptions.CheckEnum.Level3x
                 descCheck.Text = "Check parameters to the built-in functions " & _
                     "USEDIN(), TYPEOF(), and ROLESOF() for proper string " & _
                     "formatting, resolution to defined types, and type compatibility."
-            Case 5
+            Case ProcessOptions.CheckEnum.Level3xx
                 descCheck.Text = "Perform the most intensive value checking, such " & _
                     "as evaluating string literals passed through multiple " & _
                     "levels of function calls."
