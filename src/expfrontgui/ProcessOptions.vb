@@ -468,7 +468,6 @@ Public Class ProcessOptions
     ''' </summary>
     Public Function CommandLine() As String
         Dim l As New List(Of String)
-        Dim fe As String = "txt"
 
         Select Case check_level
             Case CheckEnum.Level0
