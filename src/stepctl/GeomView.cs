@@ -85,10 +85,9 @@ namespace stepctl
             }
           else
             {
-              string tmp = Marshal.PtrToStringAnsi((IntPtr) Module1.rose_op_name(Module1.rose_object_type(ro)));
               // Type names are returned upper-cased using invariant culture so comparisons do not
               // depend on the user's locale.
-              result = tmp.ToUpperInvariant();
+              result = Marshal.PtrToStringAnsi((IntPtr) Module1.rose_op_name(Module1.rose_object_type(ro))).ToUpperInvariant();
             }
         }
       
@@ -127,10 +126,9 @@ namespace stepctl
       }
     protected void raise_PickEdge( long value0, double value1, double value2, double value3)
       {
-        PickHandler handler = null;
         // Copying the delegate first means a handler removed on another thread after the null
         // check cannot cause a null call.
-        handler = PickEdge_Delegate;
+        PickHandler handler = PickEdge_Delegate;
         if (handler!=null)
         {
           handler(value0,value1,value2,value3);
@@ -152,8 +150,7 @@ namespace stepctl
       }
     protected void raise_PickFace( long value0, double value1, double value2, double value3)
       {
-        PickHandler handler = null;
-        handler = PickFace_Delegate;
+        PickHandler handler = PickFace_Delegate;
         if (handler!=null)
         {
           handler(value0,value1,value2,value3);
@@ -175,8 +172,7 @@ namespace stepctl
       }
     protected void raise_PickShape( long value0, double value1, double value2, double value3)
       {
-        PickHandler handler = null;
-        handler = PickShape_Delegate;
+        PickHandler handler = PickShape_Delegate;
         if (handler!=null)
         {
           handler(value0,value1,value2,value3);
