@@ -124,14 +124,14 @@ namespace stepctl
 	    PickEdge_Delegate -= value;
 	  }
       }
-    protected void raise_PickEdge( long value0, double value1, double value2, double value3)
+    protected void raise_PickEdge( long eid, double x, double y, double z)
       {
         // Copying the delegate first means a handler removed on another thread after the null
         // check cannot cause a null call.
         PickHandler handler = PickEdge_Delegate;
         if (handler!=null)
         {
-          handler(value0,value1,value2,value3);
+          handler(eid,x,y,z);
         }
       }
     private PickHandler PickFace_Delegate;
@@ -148,12 +148,12 @@ namespace stepctl
 	    PickFace_Delegate -= value;
 	  }
       }
-    protected void raise_PickFace( long value0, double value1, double value2, double value3)
+    protected void raise_PickFace( long eid, double x, double y, double z)
       {
         PickHandler handler = PickFace_Delegate;
         if (handler!=null)
         {
-          handler(value0,value1,value2,value3);
+          handler(eid,x,y,z);
         }
       }
     private PickHandler PickShape_Delegate;
@@ -170,12 +170,12 @@ namespace stepctl
 	    PickShape_Delegate -= value;
 	  }
       }
-    protected void raise_PickShape( long value0, double value1, double value2, double value3)
+    protected void raise_PickShape( long eid, double x, double y, double z)
       {
         PickHandler handler = PickShape_Delegate;
         if (handler!=null)
         {
-          handler(value0,value1,value2,value3);
+          handler(eid,x,y,z);
         }
       }
     unsafe protected string GetEntityStringAtt(long eid, sbyte* att)
