@@ -28,11 +28,11 @@ Partial Class Main
     Me.btnManuals = New System.Windows.Forms.Button()
     Me.btnAbout = New System.Windows.Forms.Button()
     Me.tools = New System.Windows.Forms.ListView()
-    Me.PictureBox1 = New System.Windows.Forms.PictureBox()
+    Me.picLogo = New System.Windows.Forms.PictureBox()
     Me.ToolTip1 = New System.Windows.Forms.ToolTip(Me.components)
     Me.ToolStripContainer1.ContentPanel.SuspendLayout()
     Me.ToolStripContainer1.SuspendLayout()
-    CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+    CType(Me.picLogo, System.ComponentModel.ISupportInitialize).BeginInit()
     Me.SuspendLayout()
     '
     'ToolStripContainer1
@@ -45,7 +45,7 @@ Partial Class Main
     Me.ToolStripContainer1.ContentPanel.Controls.Add(Me.btnManuals)
     Me.ToolStripContainer1.ContentPanel.Controls.Add(Me.btnAbout)
     Me.ToolStripContainer1.ContentPanel.Controls.Add(Me.tools)
-    Me.ToolStripContainer1.ContentPanel.Controls.Add(Me.PictureBox1)
+    Me.ToolStripContainer1.ContentPanel.Controls.Add(Me.picLogo)
     Me.ToolStripContainer1.ContentPanel.Size = New System.Drawing.Size(584, 237)
     Me.ToolStripContainer1.Dock = System.Windows.Forms.DockStyle.Fill
     Me.ToolStripContainer1.LeftToolStripPanelVisible = False
@@ -86,14 +86,14 @@ Partial Class Main
     Me.tools.TabIndex = 0
     Me.tools.UseCompatibleStateImageBehavior = False
     '
-    'PictureBox1
+    'picLogo
     '
-    Me.PictureBox1.Image = My.Resources.drabetro_lg
-    Me.PictureBox1.Location = New System.Drawing.Point(12, 12)
-    Me.PictureBox1.Name = "PictureBox1"
-    Me.PictureBox1.Size = New System.Drawing.Size(74, 156)
-    Me.PictureBox1.TabIndex = 7
-    Me.PictureBox1.TabStop = False
+    Me.picLogo.Image = My.Resources.drabetro_lg
+    Me.picLogo.Location = New System.Drawing.Point(12, 12)
+    Me.picLogo.Name = "picLogo"
+    Me.picLogo.Size = New System.Drawing.Size(74, 156)
+    Me.picLogo.TabIndex = 7
+    Me.picLogo.TabStop = False
     '
     'Main
     '
@@ -109,13 +109,13 @@ Partial Class Main
     Me.ToolStripContainer1.ContentPanel.ResumeLayout(False)
     Me.ToolStripContainer1.ResumeLayout(False)
     Me.ToolStripContainer1.PerformLayout()
-    CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
+    CType(Me.picLogo, System.ComponentModel.ISupportInitialize).EndInit()
     Me.ResumeLayout(False)
 
   End Sub
   Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
   Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
-  Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+  Friend WithEvents picLogo As System.Windows.Forms.PictureBox
   Friend WithEvents tools As System.Windows.Forms.ListView
   Friend WithEvents btnAbout As System.Windows.Forms.Button
   Friend WithEvents btnManuals As System.Windows.Forms.Button
