@@ -85,10 +85,9 @@ namespace stepctl
             }
           else
             {
-              string tmp = Marshal.PtrToStringAnsi((IntPtr) Module1.rose_op_name(Module1.rose_object_type(ro)));
               // Type names are returned upper-cased using invariant culture so comparisons do not
               // depend on the user's locale.
-              result = tmp.ToUpperInvariant();
+              result = Marshal.PtrToStringAnsi((IntPtr) Module1.rose_op_name(Module1.rose_object_type(ro))).ToUpperInvariant();
             }
         }
       
@@ -125,15 +124,14 @@ namespace stepctl
 	    PickEdge_Delegate -= value;
 	  }
       }
-    protected void raise_PickEdge( long value0, double value1, double value2, double value3)
+    protected void raise_PickEdge( long eid, double x, double y, double z)
       {
-        PickHandler handler = null;
         // Copying the delegate first means a handler removed on another thread after the null
         // check cannot cause a null call.
-        handler = PickEdge_Delegate;
+        PickHandler handler = PickEdge_Delegate;
         if (handler!=null)
         {
-          handler(value0,value1,value2,value3);
+          handler(eid,x,y,z);
         }
       }
     private PickHandler PickFace_Delegate;
@@ -150,13 +148,12 @@ namespace stepctl
 	    PickFace_Delegate -= value;
 	  }
       }
-    protected void raise_PickFace( long value0, double value1, double value2, double value3)
+    protected void raise_PickFace( long eid, double x, double y, double z)
       {
-        PickHandler handler = null;
-        handler = PickFace_Delegate;
+        PickHandler handler = PickFace_Delegate;
         if (handler!=null)
         {
-          handler(value0,value1,value2,value3);
+          handler(eid,x,y,z);
         }
       }
     private PickHandler PickShape_Delegate;
@@ -173,13 +170,12 @@ namespace stepctl
 	    PickShape_Delegate -= value;
 	  }
       }
-    protected void raise_PickShape( long value0, double value1, double value2, double value3)
+    protected void raise_PickShape( long eid, double x, double y, double z)
       {
-        PickHandler handler = null;
-        handler = PickShape_Delegate;
+        PickHandler handler = PickShape_Delegate;
         if (handler!=null)
         {
-          handler(value0,value1,value2,value3);
+          handler(eid,x,y,z);
         }
       }
     unsafe protected string GetEntityStringAtt(long eid, sbyte* att)
