@@ -217,8 +217,6 @@ Public Class ProcessText : Inherits RichTextBox
         Dim bottom As Integer = CInt((e.MarginBounds.Bottom) * AnInch)
         Dim left As Integer = CInt((e.MarginBounds.Left) * AnInch)
         Dim right As Integer = CInt((e.MarginBounds.Right) * AnInch)
-        Dim firstCharInPage As Integer
-        Dim lastCharInPage As Integer
         rectToPrint = New RECT
         rectToPrint.top = top
         rectToPrint.bottom = bottom
@@ -267,7 +265,7 @@ Public Class ProcessText : Inherits RichTextBox
         e.Graphics.ReleaseHdc(hdc)
 
         'MSFTEDIT.DLL's EM_FORMATRANGE message returns the character index of the next character to be printed
-        Return CInt(res.ToInt32)
+        Return res.ToInt32
     End Function
 
     Public Sub KillCommand()
