@@ -250,16 +250,14 @@ Public Class ProcessText : Inherits RichTextBox
 
         'Non-Zero wParam means render, Zero means measure
         Dim res As IntPtr = IntPtr.Zero
-        Dim wpart As IntPtr = IntPtr.Zero
         ' A non-zero wParam renders the text, while zero only measures it.
-        wpart = CType(1, IntPtr)
-        Dim lpart As IntPtr = IntPtr.Zero
+        Dim wParam As IntPtr = CType(1, IntPtr)
         ' The structure is copied to unmanaged memory because the message takes a pointer.
         ' SendMessage is synchronous, so the memory can be freed right after it returns.
-        lpart = Marshal.AllocCoTaskMem(Marshal.SizeOf(fmtRange))
-        Marshal.StructureToPtr(fmtRange, lpart, False)
-        res = SendMessage(Me.Handle, EM_FORMATRANGE, wpart, lpart)
-        Marshal.FreeCoTaskMem(lpart)
+        Dim lParam As IntPtr = Marshal.AllocCoTaskMem(Marshal.SizeOf(fmtRange))
+        Marshal.StructureToPtr(fmtRange, lParam, False)
+        res = SendMessage(Me.Handle, EM_FORMATRANGE, wParam, lParam)
+        Marshal.FreeCoTaskMem(lParam)
 
         ' GetHdc must be paired with ReleaseHdc before the Graphics object is used again.
         e.Graphics.ReleaseHdc(hdc)
