@@ -217,8 +217,6 @@ Public Class ProcessText : Inherits RichTextBox
         Dim bottom As Integer = CInt((e.MarginBounds.Bottom) * AnInch)
         Dim left As Integer = CInt((e.MarginBounds.Left) * AnInch)
         Dim right As Integer = CInt((e.MarginBounds.Right) * AnInch)
-        Dim firstCharInPage As Integer
-        Dim lastCharInPage As Integer
         rectToPrint = New RECT
         rectToPrint.top = top
         rectToPrint.bottom = bottom
@@ -252,22 +250,20 @@ Public Class ProcessText : Inherits RichTextBox
 
         'Non-Zero wParam means render, Zero means measure
         Dim res As IntPtr = IntPtr.Zero
-        Dim wpart As IntPtr = IntPtr.Zero
         ' A non-zero wParam renders the text, while zero only measures it.
-        wpart = CType(1, IntPtr)
-        Dim lpart As IntPtr = IntPtr.Zero
+        Dim wParam As IntPtr = CType(1, IntPtr)
         ' The structure is copied to unmanaged memory because the message takes a pointer.
         ' SendMessage is synchronous, so the memory can be freed right after it returns.
-        lpart = Marshal.AllocCoTaskMem(Marshal.SizeOf(fmtRange))
-        Marshal.StructureToPtr(fmtRange, lpart, False)
-        res = SendMessage(Me.Handle, EM_FORMATRANGE, wpart, lpart)
-        Marshal.FreeCoTaskMem(lpart)
+        Dim lParam As IntPtr = Marshal.AllocCoTaskMem(Marshal.SizeOf(fmtRange))
+        Marshal.StructureToPtr(fmtRange, lParam, False)
+        res = SendMessage(Me.Handle, EM_FORMATRANGE, wParam, lParam)
+        Marshal.FreeCoTaskMem(lParam)
 
         ' GetHdc must be paired with ReleaseHdc before the Graphics object is used again.
         e.Graphics.ReleaseHdc(hdc)
 
         'MSFTEDIT.DLL's EM_FORMATRANGE message returns the character index of the next character to be printed
-        Return CInt(res.ToInt32)
+        Return res.ToInt32
     End Function
 
     Public Sub KillCommand()
