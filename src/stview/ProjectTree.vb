@@ -75,7 +75,7 @@ Public Class ProjectTree
 
         ' Any error jumps to the cleanup below, so EndUpdate, the flag reset and the cursor reset
         ' always run.
-        On Error GoTo L0
+        On Error GoTo Cleanup
 
         Main.DoWaitCursor()
         Main.DoStatus("Refreshing product tree ...")
@@ -89,22 +89,22 @@ Public Class ProjectTree
         treeVals.Nodes.Clear()
 
         If (ctlView Is Nothing) Then
-            GoTo L0
+            GoTo Cleanup
         End If
 
         Dim ids As List(Of Long)
         Dim id As Long
-        Dim rel_id As Long
+        Dim shape_id As Long
 
         ids = ctlView.GetProductRoots()
         For Each id In ids
             TreeInsertProduct(id, 0)
         Next
         ids = ctlView.GetShapeRoots()
-        For Each rel_id In ids
-            TreeInsertShape(rel_id, 0)
+        For Each shape_id In ids
+            TreeInsertShape(shape_id, 0)
         Next
-L0:
+Cleanup:
         ' The placeholder has no Tag, so the visibility, colour and shape checks all treat it as a
         ' plain visible node.
         If treeVals.Nodes.Count = 0 Then
