@@ -97,9 +97,9 @@ Module UserSettings
         sKeyName = KeyName(sSection)
         k = Registry.CurrentUser.OpenSubKey(sKeyName, True)
         If k Is Nothing Then Return sDefault
-        Dim sTmp As String = CStr(k.GetValue(sValueName, sDefault))
+        Dim sValue As String = CStr(k.GetValue(sValueName, sDefault))
         k.Close()
-        Return sTmp
+        Return sValue
     End Function
     Public Function QueryBoolean(ByVal sSection As String, ByVal sValueName As String, Optional ByVal bDefault As Boolean = False) As Boolean
         'queries a Boolean value from the Registry
@@ -141,7 +141,7 @@ Module UserSettings
         Dim w As Integer = QueryDword("Forms\" & frm_name, "Width", -99)
         Dim h As Integer = QueryDword("Forms\" & frm_name, "Height", -99)
 
-        Dim BeNice As Boolean = True
+        Dim center As Boolean = True
         ' The saved position is used only if its top-left corner lies strictly inside some
         ' screen's working area and at least 10 pixels short of that area's right and bottom
         ' edges. Otherwise the form is centred, so a form saved on a monitor that is no longer
@@ -149,7 +149,7 @@ Module UserSettings
         For Each s As Screen In Screen.AllScreens()
             If (x > s.WorkingArea.X) And (x < (s.WorkingArea.Right - 10)) And _
                (y > s.WorkingArea.Y) And (y < (s.WorkingArea.Bottom - 10)) Then
-                BeNice = False
+                center = False
             End If
         Next
 
@@ -158,7 +158,7 @@ Module UserSettings
         ' becomes 800.
         If w < (frm.Width * 0.25) Then w = frm.Width
         If h < (frm.Height * 0.25) Then h = frm.Height
-        If BeNice Then
+        If center Then
             frm.StartPosition = FormStartPosition.CenterScreen
         Else
             frm.StartPosition = FormStartPosition.Manual
