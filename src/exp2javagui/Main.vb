@@ -314,7 +314,7 @@ Public Class Main
     End Sub
 
     ' File menu item click to start printing
-    Private Sub btnPrint_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_print.Click
+    Private Sub Print_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_print.Click
         Dim printerDlgResult As DialogResult = Me.dlgPrint.ShowDialog()
         If (printerDlgResult = DialogResult.OK) Then
             'Set the document name to something appropriate
@@ -323,7 +323,7 @@ Public Class Main
         End If
     End Sub
 
-    Private Sub btnPrintPreview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_preview.Click
+    Private Sub PrintPreview_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnu_preview.Click
         Me.dlgPrintPreview.ShowDialog()
     End Sub
 
@@ -356,11 +356,11 @@ Public Class Main
     End Sub
 
     'code to make the text fields auto-select all the text upon click
-    Private Sub NavItem_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles txtFile.Leave
+    Private Sub txtFile_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles txtFile.Leave
         Me.txtFileFocused = False
     End Sub
 
-    Private Sub nav_text_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtFile.GotFocus
+    Private Sub txtFile_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtFile.GotFocus
         ' Select all only when focus arrives without a mouse button pressed, for example by Tab.
         ' When focus comes from a click, the click would replace the selection, so MouseUp handles
         ' that case.
@@ -370,7 +370,7 @@ Public Class Main
         End If
     End Sub
 
-    Private Sub nav_text_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles txtFile.MouseUp
+    Private Sub txtFile_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs) Handles txtFile.MouseUp
         ' Only the first click after focus selects everything. Later clicks, or a drag that
         ' already made a selection, behave normally until the box loses focus.
         If txtFileFocused = False And txtFile.SelectionLength = 0 Then
