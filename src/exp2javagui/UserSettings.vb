@@ -117,7 +117,7 @@ Module UserSettings
         Dim Y As Integer = QueryDword("Forms\" & frm_name, "Y", -99)
         Dim Width As Integer = QueryDword("Forms\" & frm_name, "Width", -99)
         Dim Height As Integer = QueryDword("Forms\" & frm_name, "Height", -99)
-        Dim ssx As Boolean = True
+        Dim offScreen As Boolean = True
         ' check that the saved coordinates is actually on a screen
         Dim scrn As Screen
         For Each scrn In Screen.AllScreens
@@ -126,14 +126,14 @@ Module UserSettings
             ' 1920 wide, X from 1 to 1909 passes. Otherwise the form is centered.
             If (X > scrn.WorkingArea.X And X < scrn.WorkingArea.Right - 10) And _
                         (Y > scrn.WorkingArea.Y And Y < scrn.WorkingArea.Bottom - 10) Then
-                ssx = False
+                offScreen = False
             End If
         Next
         ' Saved sizes below a quarter of the current size, including -99, fall back to the current
         ' size; an 800-wide form rejects widths under 200.
         If Width < (frm.Width * 0.25) Then Width = frm.Width
         If Height < (frm.Height * 0.25) Then Height = frm.Height
-        If ssx Then
+        If offScreen Then
             frm.StartPosition = FormStartPosition.CenterScreen
         Else
             frm.StartPosition = FormStartPosition.Manual
@@ -171,8 +171,8 @@ Module UserSettings
         xml
     End Enum
     Public Function GetFilter(ByVal fmt As FileType) As String
-        Dim t1, t2 As String : t1 = String.Empty : t2 = String.Empty
-        Return GetFilter(fmt, t1, t2)
+        Dim name, dflt As String : name = String.Empty : dflt = String.Empty
+        Return GetFilter(fmt, name, dflt)
     End Function
     ''' <summary>
     ''' Returns "description|patterns" for one type and, by reference, its display name and default
@@ -221,33 +221,33 @@ Module UserSettings
         dlg.AddExtension = True
         dlg.Multiselect = False
         dlg.ValidateNames = True
-        Dim s, t1, t2 As String : s = String.Empty : t1 = String.Empty : t2 = String.Empty
+        Dim s, name, dflt As String : s = String.Empty : name = String.Empty : dflt = String.Empty
         For i = 0 To fmts.Length - 1
             If i > 0 Then s += "|"
-            s += GetFilter(fmts(i), t1, t2)
+            s += GetFilter(fmts(i), name, dflt)
             ' The dialog title comes from the first type listed.
-            If i = 0 Then dlg.Title = String.Format("Open {0} File", t1)
+            If i = 0 Then dlg.Title = String.Format("Open {0} File", name)
         Next
         ' add common filters
         If fmts.Length > 0 Then s += "|"
-        s += UserSettings.GetFilter(FileType.any, t1, t2)
+        s += UserSettings.GetFilter(FileType.any, name, dflt)
         dlg.Filter = s
-        If fmts.Length = 0 Then dlg.Title = String.Format("Open {0} File", t1)
+        If fmts.Length = 0 Then dlg.Title = String.Format("Open {0} File", name)
     End Sub
     Public Sub ConfigDialog(ByVal dlg As SaveFileDialog, ByVal ParamArray fmts() As FileType)
         dlg.AddExtension = True
-        Dim s, t1, t2 As String : s = String.Empty : t1 = String.Empty : t2 = String.Empty
+        Dim s, name, dflt As String : s = String.Empty : name = String.Empty : dflt = String.Empty
         For i = 0 To fmts.Length - 1
             If i > 0 Then s += "|"
-            s += GetFilter(fmts(i), t1, t2)
+            s += GetFilter(fmts(i), name, dflt)
             ' In a single-line If, both statements after Then depend on the condition.
-            If i = 0 Then dlg.Title = String.Format("Save {0} File", t1) : dlg.DefaultExt = t2
+            If i = 0 Then dlg.Title = String.Format("Save {0} File", name) : dlg.DefaultExt = dflt
         Next
         ' add common filters
         If fmts.Length > 0 Then s += "|"
-        s += GetFilter(FileType.any, t1, t2)
+        s += GetFilter(FileType.any, name, dflt)
         dlg.Filter = s
-        If fmts.Length = 0 Then dlg.Title = String.Format("Save {0} File", t1) : dlg.DefaultExt = t2
+        If fmts.Length = 0 Then dlg.Title = String.Format("Save {0} File", name) : dlg.DefaultExt = dflt
     End Sub
 
     ''' <summary>
