@@ -29,10 +29,10 @@ Partial Class Main
         Me.grpSettings = New System.Windows.Forms.GroupBox
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel
         Me.txtPackage = New System.Windows.Forms.TextBox
-        Me.Label3 = New System.Windows.Forms.Label
+        Me.lblOutDir = New System.Windows.Forms.Label
         Me.txtOutDir = New System.Windows.Forms.TextBox
         Me.btnOutDir = New System.Windows.Forms.Button
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lblPackage = New System.Windows.Forms.Label
         Me.btnFile = New System.Windows.Forms.Button
         Me.txtFile = New System.Windows.Forms.TextBox
         Me.appicon = New System.Windows.Forms.PictureBox
@@ -111,10 +111,10 @@ Partial Class Main
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel2.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle)
         Me.TableLayoutPanel2.Controls.Add(Me.txtPackage, 1, 1)
-        Me.TableLayoutPanel2.Controls.Add(Me.Label3, 0, 0)
+        Me.TableLayoutPanel2.Controls.Add(Me.lblOutDir, 0, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.txtOutDir, 1, 0)
         Me.TableLayoutPanel2.Controls.Add(Me.btnOutDir, 2, 0)
-        Me.TableLayoutPanel2.Controls.Add(Me.Label1, 0, 1)
+        Me.TableLayoutPanel2.Controls.Add(Me.lblPackage, 0, 1)
         Me.TableLayoutPanel2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel2.Location = New System.Drawing.Point(3, 16)
         Me.TableLayoutPanel2.Name = "TableLayoutPanel2"
@@ -136,16 +136,16 @@ Partial Class Main
         Me.ToolTip1.SetToolTip(Me.txtPackage, "Name for the final package branch. By default, the name of the EXPRESS schema is " & _
                 "used.")
         '
-        'Label3
+        'lblOutDir
         '
-        Me.Label3.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(3, 6)
-        Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(68, 13)
-        Me.Label3.TabIndex = 4
-        Me.Label3.Text = "Output folder"
-        Me.ToolTip1.SetToolTip(Me.Label3, "Directory that the compiler should work in.   By default, it is the same director" & _
+        Me.lblOutDir.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.lblOutDir.AutoSize = True
+        Me.lblOutDir.Location = New System.Drawing.Point(3, 6)
+        Me.lblOutDir.Name = "lblOutDir"
+        Me.lblOutDir.Size = New System.Drawing.Size(68, 13)
+        Me.lblOutDir.TabIndex = 4
+        Me.lblOutDir.Text = "Output folder"
+        Me.ToolTip1.SetToolTip(Me.lblOutDir, "Directory that the compiler should work in.   By default, it is the same director" & _
                 "y as the EXPRESS file")
         '
         'txtOutDir
@@ -172,15 +172,15 @@ Partial Class Main
         Me.btnOutDir.Text = "..."
         Me.btnOutDir.UseVisualStyleBackColor = True
         '
-        'Label1
+        'lblPackage
         '
-        Me.Label1.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(3, 31)
-        Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(50, 13)
-        Me.Label1.TabIndex = 6
-        Me.Label1.Text = "Package"
+        Me.lblPackage.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.lblPackage.AutoSize = True
+        Me.lblPackage.Location = New System.Drawing.Point(3, 31)
+        Me.lblPackage.Name = "lblPackage"
+        Me.lblPackage.Size = New System.Drawing.Size(50, 13)
+        Me.lblPackage.TabIndex = 6
+        Me.lblPackage.Text = "Package"
         '
         'btnFile
         '
@@ -452,9 +452,9 @@ Partial Class Main
     Friend WithEvents txtOutDir As System.Windows.Forms.TextBox
     Friend WithEvents btnClear As System.Windows.Forms.Button
     Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents lblOutDir As System.Windows.Forms.Label
     Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
     Friend WithEvents txtPackage As System.Windows.Forms.TextBox
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblPackage As System.Windows.Forms.Label
 
 End Class
