@@ -165,8 +165,8 @@ Module UserSettings
         ' is centred.
         Dim form_x As Integer = QueryDword("Forms\" & frm_name, "X", -99)
         Dim form_y As Integer = QueryDword("Forms\" & frm_name, "Y", -99)
-        Dim form_x2 As Integer = QueryDword("Forms\" & frm_name, "Width", -99)
-        Dim form_y2 As Integer = QueryDword("Forms\" & frm_name, "Height", -99)
+        Dim form_width As Integer = QueryDword("Forms\" & frm_name, "Width", -99)
+        Dim form_height As Integer = QueryDword("Forms\" & frm_name, "Height", -99)
 
         Dim want_center As Boolean = True
         For Each scr As Windows.Forms.Screen In Windows.Forms.Screen.AllScreens
@@ -181,15 +181,15 @@ Module UserSettings
 
         ' Stored sizes under a quarter of the current size, including -99, fall back to the
         ' current size. For example, a form 800 wide rejects any stored width below 200.
-        If form_x2 < frm.Width * 0.25 Then form_x2 = frm.Width
-        If form_y2 < frm.Height * 0.25 Then form_y2 = frm.Height
+        If form_width < frm.Width * 0.25 Then form_width = frm.Width
+        If form_height < frm.Height * 0.25 Then form_height = frm.Height
 
         If want_center Then
             ' When centring, the stored size is not applied.
             frm.StartPosition = Windows.Forms.FormStartPosition.CenterScreen
         Else
             frm.StartPosition = Windows.Forms.FormStartPosition.Manual
-            frm.SetDesktopBounds(form_x, form_y, form_x2, form_y2)
+            frm.SetDesktopBounds(form_x, form_y, form_width, form_height)
         End If
 
     End Sub
@@ -232,9 +232,9 @@ Module UserSettings
 
     'For open dialog
     Public Function GetFilter(fmt As FileType) As String
-        Dim n As String = String.Empty
-        Dim x As String = String.Empty
-        Return GetFilter(fmt, n, x)
+        Dim name As String = String.Empty
+        Dim dflt As String = String.Empty
+        Return GetFilter(fmt, name, dflt)
     End Function
 
     ''' <summary>
