@@ -271,18 +271,15 @@ Inherits RichTextBox
         fmtRange.rc = rectToPrint
         fmtRange.rcPage = rectPage
 
-        Dim res As IntPtr = IntPtr.Zero
         ' A wParam of 1 renders the text; 0 would only measure it.
         Dim wpar As IntPtr = New IntPtr(1)
-        Dim lpar As IntPtr = IntPtr.Zero
-        lpar = IntPtr.Zero
 
         ' The message takes a pointer, so the structure is copied to unmanaged memory. The memory
         ' is freed once the synchronous SendMessage returns.
-        lpar = Marshal.AllocCoTaskMem(Marshal.SizeOf(fmtRange))
+        Dim lpar As IntPtr = Marshal.AllocCoTaskMem(Marshal.SizeOf(fmtRange))
         Marshal.StructureToPtr(fmtRange, lpar, False)
 
-        res = SendMessage(Me.Handle, EM_FORMATRANGE, wpar, lpar)
+        Dim res As IntPtr = SendMessage(Me.Handle, EM_FORMATRANGE, wpar, lpar)
 
         Marshal.FreeCoTaskMem(lpar)
 
