@@ -42,7 +42,7 @@ Partial Class DlgOptions
         Me.chkDirect = New System.Windows.Forms.CheckBox()
         Me.chkLandscape = New System.Windows.Forms.CheckBox()
         Me.btnFont = New System.Windows.Forms.Button()
-        Me.txtFontName = New System.Windows.Forms.Label()
+        Me.lblFontName = New System.Windows.Forms.Label()
         Me.grpFont = New System.Windows.Forms.GroupBox()
         Me.TableLayoutPanel4 = New System.Windows.Forms.TableLayoutPanel()
         Me.txtFontSample = New System.Windows.Forms.TextBox()
@@ -258,16 +258,16 @@ Partial Class DlgOptions
         Me.btnFont.Text = "Select"
         Me.btnFont.UseVisualStyleBackColor = True
         '
-        'txtFontName
+        'lblFontName
         '
-        Me.txtFontName.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+        Me.lblFontName.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.txtFontName.Location = New System.Drawing.Point(3, 29)
-        Me.txtFontName.Name = "txtFontName"
-        Me.txtFontName.Size = New System.Drawing.Size(327, 20)
-        Me.txtFontName.TabIndex = 6
-        Me.txtFontName.Text = "Label3"
-        Me.txtFontName.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.lblFontName.Location = New System.Drawing.Point(3, 29)
+        Me.lblFontName.Name = "lblFontName"
+        Me.lblFontName.Size = New System.Drawing.Size(327, 20)
+        Me.lblFontName.TabIndex = 6
+        Me.lblFontName.Text = "Label3"
+        Me.lblFontName.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
         '
         'grpFont
         '
@@ -285,7 +285,7 @@ Partial Class DlgOptions
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.TableLayoutPanel4.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.TableLayoutPanel4.Controls.Add(Me.txtFontSample, 0, 0)
-        Me.TableLayoutPanel4.Controls.Add(Me.txtFontName, 0, 1)
+        Me.TableLayoutPanel4.Controls.Add(Me.lblFontName, 0, 1)
         Me.TableLayoutPanel4.Controls.Add(Me.btnFont, 1, 0)
         Me.TableLayoutPanel4.Dock = System.Windows.Forms.DockStyle.Fill
         Me.TableLayoutPanel4.Location = New System.Drawing.Point(3, 16)
@@ -444,7 +444,7 @@ Partial Class DlgOptions
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents chkLandscape As System.Windows.Forms.CheckBox
     Friend WithEvents btnFont As System.Windows.Forms.Button
-    Friend WithEvents txtFontName As System.Windows.Forms.Label
+    Friend WithEvents lblFontName As System.Windows.Forms.Label
     Friend WithEvents grpFont As System.Windows.Forms.GroupBox
     Friend WithEvents txtFontSample As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox

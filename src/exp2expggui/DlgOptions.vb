@@ -195,7 +195,7 @@ Public Class DlgOptions
     End Sub
 
     Private Sub UpdateFont(ByVal f As Font)
-        txtFontName.Text = String.Format("{0}, {1}pt", f.Name, f.SizeInPoints)
+        lblFontName.Text = String.Format("{0}, {1}pt", f.Name, f.SizeInPoints)
         txtFontSample.Font = f
     End Sub
 
