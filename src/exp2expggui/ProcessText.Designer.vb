@@ -43,7 +43,7 @@ Partial Class ProcessText
         cr.cpMax = charTo
 
         Dim fmt As New FORMATRANGE
-        Dim rdc, res As IntPtr
+        Dim rdc, lpar As IntPtr
 
         Dim mainrect, pagerect As New RECT
 
@@ -65,18 +65,15 @@ Partial Class ProcessText
         fmt.rc = mainrect ' display
         fmt.rcPage = pagerect ' paper
 
-        Dim result As IntPtr = IntPtr.Zero
-        Dim wpar As IntPtr = IntPtr.Zero
+        Dim result As IntPtr
+        Dim wpar As IntPtr = New IntPtr(1)
 
-        wpar = New IntPtr(1)
-        res = IntPtr.Zero
+        lpar = Runtime.InteropServices.Marshal.AllocCoTaskMem(Runtime.InteropServices.Marshal.SizeOf(fmt))
+        Runtime.InteropServices.Marshal.StructureToPtr(fmt, lpar, False)
 
-        res = Runtime.InteropServices.Marshal.AllocCoTaskMem(Runtime.InteropServices.Marshal.SizeOf(fmt))
-        Runtime.InteropServices.Marshal.StructureToPtr(fmt, res, False)
+        result = SendMessage(Handle, EM_FORMATRANGE, wpar, lpar)
 
-        result = SendMessage(Handle, EM_FORMATRANGE, wpar, res)
-
-        Runtime.InteropServices.Marshal.FreeCoTaskMem(res)
+        Runtime.InteropServices.Marshal.FreeCoTaskMem(lpar)
         e.Graphics.ReleaseHdc(rdc)
 
         Return result.ToInt32
