@@ -335,12 +335,12 @@ Public Class Main
     '   ==== File Navigation Text Box
     Private txtFileFocused As Boolean
 
-    Private Sub NavItem_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.Leave
+    Private Sub txtFile_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.Leave
         ' This is reset so that the next click into the box selects all again.
         txtFileFocused = False
     End Sub
 
-    Private Sub nav_text_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.GotFocus
+    Private Sub txtFile_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.GotFocus
         ' Focus arriving from the keyboard selects all text at once. A mouse click is handled in
         ' MouseUp instead, so that the click does not undo the selection.
         If Control.MouseButtons = Windows.Forms.MouseButtons.None Then
@@ -349,7 +349,7 @@ Public Class Main
         End If
     End Sub
 
-    Private Sub nav_text_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtFile.MouseUp
+    Private Sub txtFile_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtFile.MouseUp
         ' The text is selected in full only on the first click after focus, and only if the user
         ' did not drag out a selection of their own.
         If txtFileFocused = False And txtFile.SelectionLength = 0 Then
@@ -438,14 +438,14 @@ Public Class Main
         e.HasMorePages = checkPrint < procwin.TextLength
     End Sub
 
-    Private Sub btnPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_print.Click
+    Private Sub Print_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_print.Click
         If dlgPrint.ShowDialog = Windows.Forms.DialogResult.OK Then
             PrintDoc.DocumentName = "Checking Results"
             PrintDoc.Print()
         End If
     End Sub
 
-    Private Sub btnPrintPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_preview.Click
+    Private Sub PrintPreview_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnu_preview.Click
         dlgPrintPreview.ShowDialog()
     End Sub
 
