@@ -424,7 +424,7 @@ Public Class Main
 
     End Sub
 
-    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_print.Click
+    Private Sub Print_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_print.Click
         ' print message box with control button
         If dlgPrint.ShowDialog() <> DialogResult.OK Then
             Return
@@ -436,7 +436,7 @@ Public Class Main
 
     End Sub
 
-    Private Sub btnPrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_preview.Click
+    Private Sub PrintPreview_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu_preview.Click
         dlgPrintPreview.ShowDialog()
     End Sub
 
@@ -475,11 +475,11 @@ Public Class Main
 
     Dim txtFileFocused As Boolean
 
-    Private Sub NavItem_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.Leave
+    Private Sub txtFile_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.Leave
         txtFileFocused = False
     End Sub
 
-    Private Sub nav_text_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.GotFocus
+    Private Sub txtFile_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtFile.GotFocus
         ' Select all the text if the mouse button didn't cause focus.
         If MouseButtons = Windows.Forms.MouseButtons.None Then
             txtFile.SelectAll()
@@ -487,7 +487,7 @@ Public Class Main
         End If
     End Sub
 
-    Private Sub nav_text_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtFile.MouseUp
+    Private Sub txtFile_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles txtFile.MouseUp
         ' Select all the text if we just got focus and
         ' there is no selection now.
         If (Not txtFileFocused) And (txtFile.SelectionLength = 0) Then
