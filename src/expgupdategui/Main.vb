@@ -11,9 +11,9 @@ Public Class Main
     Enum RunStage
         ''' <summary>Starting to process</summary>
         Initial
-        ''' <summary>Running express2encodings</summary>
+        ''' <summary>Running express2expg</summary>
         ExpressCompile
-        ''' <summary>Running expgmigrate</summary>
+        ''' <summary>Running expgfront</summary>
         ExpressGMigrate
         ''' <summary>Copy renamed files to their original names.</summary>
         RenameResults
