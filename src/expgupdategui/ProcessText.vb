@@ -273,23 +273,19 @@ Public Class ProcessText : Inherits RichTextBox
         '//to be printed for this monochromatic instance. The return value
         '//is the last+1 character printed, which you in turn use as the
         '//starting point for the next page.
-        Dim res As IntPtr = IntPtr.Zero
 
-
-        Dim lpRange As IntPtr = IntPtr.Zero
         '    // Notice that we don't use GCHandle freeHandle = GCHandle.Alloc(range, GCHandleType.Pinned); here.
         '    // It's because GCHandleType.Pinned doesn't work for complex types.
         '    // instead we will use Marshal.AllocCoTaskMem
-        lpRange = New IntPtr(1)
+        Dim wParam As New IntPtr(1)
         '    // Get the memory address of the range struct
-        Dim formatRangeBuffer As IntPtr = IntPtr.Zero
         ' SendMessage takes a pointer, so the struct is copied to unmanaged memory and freed right
         ' after the call.
-        formatRangeBuffer = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(fmtRange))
+        Dim formatRangeBuffer As IntPtr = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(System.Runtime.InteropServices.Marshal.SizeOf(fmtRange))
         '    // Converts a value type instance into a structure
         System.Runtime.InteropServices.Marshal.StructureToPtr(fmtRange, formatRangeBuffer, False)
 
-        res = SendMessage(Me.Handle, EM_FORMATRANGE, lpRange, formatRangeBuffer)
+        Dim res As IntPtr = SendMessage(Me.Handle, EM_FORMATRANGE, wParam, formatRangeBuffer)
 
         Runtime.InteropServices.Marshal.FreeCoTaskMem(formatRangeBuffer)
 
