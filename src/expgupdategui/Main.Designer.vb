@@ -27,12 +27,12 @@ Partial Class Main
         Me.btnStart = New System.Windows.Forms.Button()
         Me.optpanel = New System.Windows.Forms.Panel()
         Me.tblInput = New System.Windows.Forms.TableLayoutPanel()
-        Me.Label5 = New System.Windows.Forms.Label()
+        Me.lblExpress = New System.Windows.Forms.Label()
         Me.txtFile = New System.Windows.Forms.TextBox()
         Me.btnFile2 = New System.Windows.Forms.Button()
         Me.btnFile = New System.Windows.Forms.Button()
         Me.txtFile2 = New System.Windows.Forms.TextBox()
-        Me.Label4 = New System.Windows.Forms.Label()
+        Me.lblDiagram = New System.Windows.Forms.Label()
         Me.chkVerbose = New System.Windows.Forms.CheckBox()
         Me.appicon = New System.Windows.Forms.PictureBox()
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
@@ -95,12 +95,12 @@ Partial Class Main
         Me.tblInput.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.tblInput.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.tblInput.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
-        Me.tblInput.Controls.Add(Me.Label5, 0, 1)
+        Me.tblInput.Controls.Add(Me.lblExpress, 0, 1)
         Me.tblInput.Controls.Add(Me.txtFile, 1, 0)
         Me.tblInput.Controls.Add(Me.btnFile2, 2, 1)
         Me.tblInput.Controls.Add(Me.btnFile, 2, 0)
         Me.tblInput.Controls.Add(Me.txtFile2, 1, 1)
-        Me.tblInput.Controls.Add(Me.Label4, 0, 0)
+        Me.tblInput.Controls.Add(Me.lblDiagram, 0, 0)
         Me.tblInput.Controls.Add(Me.chkVerbose, 1, 2)
         Me.tblInput.Location = New System.Drawing.Point(0, 3)
         Me.tblInput.Name = "tblInput"
@@ -111,15 +111,15 @@ Partial Class Main
         Me.tblInput.Size = New System.Drawing.Size(550, 83)
         Me.tblInput.TabIndex = 0
         '
-        'Label5
+        'lblExpress
         '
-        Me.Label5.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.Label5.AutoSize = True
-        Me.Label5.Location = New System.Drawing.Point(3, 37)
-        Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(130, 13)
-        Me.Label5.TabIndex = 6
-        Me.Label5.Text = "EXPRESS File(s) to import"
+        Me.lblExpress.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.lblExpress.AutoSize = True
+        Me.lblExpress.Location = New System.Drawing.Point(3, 37)
+        Me.lblExpress.Name = "lblExpress"
+        Me.lblExpress.Size = New System.Drawing.Size(130, 13)
+        Me.lblExpress.TabIndex = 6
+        Me.lblExpress.Text = "EXPRESS File(s) to import"
         '
         'txtFile
         '
@@ -163,15 +163,15 @@ Partial Class Main
         Me.txtFile2.TabIndex = 2
         Me.ToolTip1.SetToolTip(Me.txtFile2, "EXPRESS files with new or changed definitions")
         '
-        'Label4
+        'lblDiagram
         '
-        Me.Label4.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.Label4.AutoSize = True
-        Me.Label4.Location = New System.Drawing.Point(3, 8)
-        Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(108, 13)
-        Me.Label4.TabIndex = 5
-        Me.Label4.Text = "EXPRESS-G diagram"
+        Me.lblDiagram.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.lblDiagram.AutoSize = True
+        Me.lblDiagram.Location = New System.Drawing.Point(3, 8)
+        Me.lblDiagram.Name = "lblDiagram"
+        Me.lblDiagram.Size = New System.Drawing.Size(108, 13)
+        Me.lblDiagram.TabIndex = 5
+        Me.lblDiagram.Text = "EXPRESS-G diagram"
         '
         'chkVerbose
         '
@@ -432,7 +432,7 @@ Partial Class Main
     Friend WithEvents btnFile2 As System.Windows.Forms.Button
     Friend WithEvents txtFile2 As System.Windows.Forms.TextBox
     Friend WithEvents tblInput As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents Label5 As System.Windows.Forms.Label
-    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents lblExpress As System.Windows.Forms.Label
+    Friend WithEvents lblDiagram As System.Windows.Forms.Label
 
 End Class
