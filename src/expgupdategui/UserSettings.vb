@@ -181,14 +181,14 @@ Module UserSettings
         NewHeight = QueryDword("Forms\" & frm_name, "Height", -99)
 
         'check if previous location visible on any screen
-        Dim visible As Boolean = True
+        Dim want_center As Boolean = True
         ' The saved top-left point must lie strictly inside some screen's working area, with at
-        ' least 10 pixels to spare before the right and bottom edges. If it does, visible becomes
+        ' least 10 pixels to spare before the right and bottom edges. If it does, want_center becomes
         ' False and the saved bounds are used; otherwise the form is centered.
         For Each screen As System.Windows.Forms.Screen In System.Windows.Forms.Screen.AllScreens
             If NewX > screen.WorkingArea.X And NewX < (screen.WorkingArea.Right - 10) Then
                 If NewY > screen.WorkingArea.Y And NewY < (screen.WorkingArea.Bottom - 10) Then
-                    visible = False
+                    want_center = False
                 End If
             End If
         Next
@@ -199,7 +199,7 @@ Module UserSettings
         If NewWidth < (frm.Width * 0.25) Then NewWidth = frm.Width
         If NewHeight < (frm.Height * 0.25) Then NewHeight = frm.Height
 
-        If visible Then
+        If want_center Then
             frm.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Else
             frm.StartPosition = System.Windows.Forms.FormStartPosition.Manual
