@@ -34,7 +34,7 @@ Partial Class DlgOptions
         Me.Label3 = New System.Windows.Forms.Label()
         Me.chkHideEmpty = New System.Windows.Forms.CheckBox()
         Me.chkNoJs = New System.Windows.Forms.CheckBox()
-        Me.GroupBox3 = New System.Windows.Forms.GroupBox()
+        Me.grpFormat = New System.Windows.Forms.GroupBox()
         Me.TableLayoutPanel2 = New System.Windows.Forms.TableLayoutPanel()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.chkNoBoilerplate = New System.Windows.Forms.CheckBox()
@@ -42,16 +42,16 @@ Partial Class DlgOptions
         Me.chkExitURL = New System.Windows.Forms.CheckBox()
         Me.txtExitURL = New System.Windows.Forms.TextBox()
         Me.txtExitText = New System.Windows.Forms.TextBox()
-        Me.GroupBox1 = New System.Windows.Forms.GroupBox()
+        Me.grpExitLink = New System.Windows.Forms.GroupBox()
         Me.TableLayoutPanel3 = New System.Windows.Forms.TableLayoutPanel()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.grpComments.SuspendLayout()
         Me.FlowLayoutPanel1.SuspendLayout()
-        Me.GroupBox3.SuspendLayout()
+        Me.grpFormat.SuspendLayout()
         Me.TableLayoutPanel2.SuspendLayout()
-        Me.GroupBox1.SuspendLayout()
+        Me.grpExitLink.SuspendLayout()
         Me.TableLayoutPanel3.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -191,17 +191,17 @@ Partial Class DlgOptions
         Me.chkNoJs.Text = "No JavaScript for table sorting"
         Me.chkNoJs.UseVisualStyleBackColor = True
         '
-        'GroupBox3
+        'grpFormat
         '
-        Me.GroupBox3.AutoSize = True
-        Me.GroupBox3.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-        Me.GroupBox3.Controls.Add(Me.TableLayoutPanel2)
-        Me.GroupBox3.Location = New System.Drawing.Point(250, 12)
-        Me.GroupBox3.Name = "GroupBox3"
-        Me.GroupBox3.Size = New System.Drawing.Size(260, 114)
-        Me.GroupBox3.TabIndex = 2
-        Me.GroupBox3.TabStop = False
-        Me.GroupBox3.Text = "Format Options"
+        Me.grpFormat.AutoSize = True
+        Me.grpFormat.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.grpFormat.Controls.Add(Me.TableLayoutPanel2)
+        Me.grpFormat.Location = New System.Drawing.Point(250, 12)
+        Me.grpFormat.Name = "grpFormat"
+        Me.grpFormat.Size = New System.Drawing.Size(260, 114)
+        Me.grpFormat.TabIndex = 2
+        Me.grpFormat.TabStop = False
+        Me.grpFormat.Text = "Format Options"
         '
         'TableLayoutPanel2
         '
@@ -287,16 +287,16 @@ Partial Class DlgOptions
         Me.txtExitText.Size = New System.Drawing.Size(425, 20)
         Me.txtExitText.TabIndex = 2
         '
-        'GroupBox1
+        'grpExitLink
         '
-        Me.GroupBox1.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-        Me.GroupBox1.Controls.Add(Me.TableLayoutPanel3)
-        Me.GroupBox1.Location = New System.Drawing.Point(15, 179)
-        Me.GroupBox1.Name = "GroupBox1"
-        Me.GroupBox1.Size = New System.Drawing.Size(495, 104)
-        Me.GroupBox1.TabIndex = 3
-        Me.GroupBox1.TabStop = False
-        Me.GroupBox1.Text = "Exit Link"
+        Me.grpExitLink.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        Me.grpExitLink.Controls.Add(Me.TableLayoutPanel3)
+        Me.grpExitLink.Location = New System.Drawing.Point(15, 179)
+        Me.grpExitLink.Name = "grpExitLink"
+        Me.grpExitLink.Size = New System.Drawing.Size(495, 104)
+        Me.grpExitLink.TabIndex = 3
+        Me.grpExitLink.TabStop = False
+        Me.grpExitLink.Text = "Exit Link"
         '
         'TableLayoutPanel3
         '
@@ -350,8 +350,8 @@ Partial Class DlgOptions
         Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
         Me.CancelButton = Me.Cancel_Button
         Me.ClientSize = New System.Drawing.Size(519, 345)
-        Me.Controls.Add(Me.GroupBox1)
-        Me.Controls.Add(Me.GroupBox3)
+        Me.Controls.Add(Me.grpExitLink)
+        Me.Controls.Add(Me.grpFormat)
         Me.Controls.Add(Me.grpComments)
         Me.Controls.Add(Me.btnDefaults)
         Me.Controls.Add(Me.TableLayoutPanel1)
@@ -366,12 +366,12 @@ Partial Class DlgOptions
         Me.grpComments.ResumeLayout(False)
         Me.FlowLayoutPanel1.ResumeLayout(False)
         Me.FlowLayoutPanel1.PerformLayout()
-        Me.GroupBox3.ResumeLayout(False)
-        Me.GroupBox3.PerformLayout()
+        Me.grpFormat.ResumeLayout(False)
+        Me.grpFormat.PerformLayout()
         Me.TableLayoutPanel2.ResumeLayout(False)
         Me.TableLayoutPanel2.PerformLayout()
-        Me.GroupBox1.ResumeLayout(False)
-        Me.GroupBox1.PerformLayout()
+        Me.grpExitLink.ResumeLayout(False)
+        Me.grpExitLink.PerformLayout()
         Me.TableLayoutPanel3.ResumeLayout(False)
         Me.TableLayoutPanel3.PerformLayout()
         Me.ResumeLayout(False)
@@ -385,13 +385,13 @@ Partial Class DlgOptions
     Friend WithEvents grpComments As System.Windows.Forms.GroupBox
     Friend WithEvents chkHideEmpty As System.Windows.Forms.CheckBox
     Friend WithEvents chkNoJs As System.Windows.Forms.CheckBox
-    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents grpFormat As System.Windows.Forms.GroupBox
     Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents txtMaxsubs As System.Windows.Forms.TextBox
     Friend WithEvents chkExitURL As System.Windows.Forms.CheckBox
     Friend WithEvents txtExitURL As System.Windows.Forms.TextBox
     Friend WithEvents txtExitText As System.Windows.Forms.TextBox
-    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents grpExitLink As System.Windows.Forms.GroupBox
     Friend WithEvents chkNoBoilerplate As System.Windows.Forms.CheckBox
     Friend WithEvents FlowLayoutPanel1 As System.Windows.Forms.FlowLayoutPanel
     Friend WithEvents optBefore As System.Windows.Forms.RadioButton
