@@ -162,8 +162,7 @@ Public Class ProcessText
   Protected cmdproc As Process
 
   Public Event ProcessRunChange(ByVal sender As Object, ByVal running As Boolean)
-  Public Delegate Sub ProcessOutputFinishedEventHandler(ByVal sender As Object)
-  Public Event ProcessOutputFinished As ProcessOutputFinishedEventHandler
+  Public Event ProcessOutputFinished(ByVal sender As Object)
 
   <StructLayout(LayoutKind.Sequential)> _
   Private Structure RECT
@@ -293,7 +292,7 @@ Public Class ProcessText
   Private Sub Process_Exited(ByVal sender As Object, ByVal e As EventArgs)
     If InvokeRequired Then
       Dim d As New RunningCallback(AddressOf DoRunChanged)
-      Invoke(d, New [Object]() {False})
+      Invoke(d, New Object() {False})
     Else
       DoRunChanged(False)
     End If
@@ -318,7 +317,7 @@ Public Class ProcessText
   Public Overridable Sub AddText(ByVal txt As String)
     If InvokeRequired Then
       Dim d As New AddTextCallback(AddressOf AddText)
-      Invoke(d, New [Object]() {txt})
+      Invoke(d, New Object() {txt})
       Return
     End If
 
@@ -339,7 +338,7 @@ Public Class ProcessText
   Public Overridable Sub AddErrorText(ByVal txt As String)
     If InvokeRequired Then
       Dim d As New AddTextCallback(AddressOf AddErrorText)
-      Invoke(d, New [Object]() {txt})
+      Invoke(d, New Object() {txt})
       Return
     End If
 
