@@ -571,7 +571,7 @@ Module UserSettings
   End Function
 
   Public Sub RestoreFormLayout(ByRef frm As Form, Optional frm_name As String = "")
-    Dim visible As Boolean
+    Dim offscreen As Boolean
     Dim tempScreen As Screen
     Dim x As Integer
     Dim y As Integer
@@ -588,14 +588,14 @@ Module UserSettings
     width = QueryDword("Forms\" + frm_name, "Width", -99)
     height = QueryDword("Forms\" + frm_name, "Height", -99)
 
-    ' visible stays True only when the saved top-left corner lies strictly inside no screen's
+    ' offscreen stays True only when the saved top-left corner lies strictly inside no screen's
     ' working area, at least 10 pixels from its right and bottom edges. In that case the form is
     ' centred instead of placed.
-    visible = True
+    offscreen = True
     For Each tempScreen In Screen.AllScreens
       If x > tempScreen.WorkingArea.X And x < tempScreen.WorkingArea.Right - 10 And
        y > tempScreen.WorkingArea.Y And y < tempScreen.WorkingArea.Bottom - 10 Then
-        visible = False
+        offscreen = False
       End If
     Next
     ' A saved size below a quarter of the designed size falls back to the designed size. For
@@ -603,7 +603,7 @@ Module UserSettings
     If width < frm.Width * 0.25 Then width = frm.Width
     If height < frm.Height * 0.25 Then height = frm.Height
 
-    If visible Then
+    If offscreen Then
       frm.StartPosition = FormStartPosition.CenterScreen
     Else
       frm.StartPosition = FormStartPosition.Manual
