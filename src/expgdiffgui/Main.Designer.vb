@@ -7,10 +7,10 @@ Partial Class Main
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Main))
         Me.tblInput = New System.Windows.Forms.TableLayoutPanel
-        Me.Label1 = New System.Windows.Forms.Label
+        Me.lblFile = New System.Windows.Forms.Label
         Me.txtFile = New System.Windows.Forms.TextBox
         Me.btnFile = New System.Windows.Forms.Button
-        Me.Label2 = New System.Windows.Forms.Label
+        Me.lblFile2 = New System.Windows.Forms.Label
         Me.txtFile2 = New System.Windows.Forms.TextBox
         Me.btnFile2 = New System.Windows.Forms.Button
         Me.flowOptions = New System.Windows.Forms.FlowLayoutPanel
@@ -32,10 +32,10 @@ Partial Class Main
         Me.tblInput.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.AutoSize))
         Me.tblInput.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
         Me.tblInput.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.AutoSize))
-        Me.tblInput.Controls.Add(Me.Label1, 0, 0)
+        Me.tblInput.Controls.Add(Me.lblFile, 0, 0)
         Me.tblInput.Controls.Add(Me.txtFile, 1, 0)
         Me.tblInput.Controls.Add(Me.btnFile, 2, 0)
-        Me.tblInput.Controls.Add(Me.Label2, 0, 1)
+        Me.tblInput.Controls.Add(Me.lblFile2, 0, 1)
         Me.tblInput.Controls.Add(Me.txtFile2, 1, 1)
         Me.tblInput.Controls.Add(Me.btnFile2, 2, 1)
         Me.tblInput.Controls.Add(Me.flowOptions, 0, 2)
@@ -44,11 +44,11 @@ Partial Class Main
         Me.tblInput.Name = "tblInput"
         Me.tblInput.RowCount = 3
         '
-        'Label1
+        'lblFile
         '
-        Me.Label1.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.Label1.AutoSize = True
-        Me.Label1.Text = "Old diagram:"
+        Me.lblFile.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.lblFile.AutoSize = True
+        Me.lblFile.Text = "Old diagram:"
         '
         'txtFile
         '
@@ -61,11 +61,11 @@ Partial Class Main
         Me.btnFile.Size = New System.Drawing.Size(30, 23)
         Me.btnFile.Text = "..."
         '
-        'Label2
+        'lblFile2
         '
-        Me.Label2.Anchor = System.Windows.Forms.AnchorStyles.Left
-        Me.Label2.AutoSize = True
-        Me.Label2.Text = "New diagram:"
+        Me.lblFile2.Anchor = System.Windows.Forms.AnchorStyles.Left
+        Me.lblFile2.AutoSize = True
+        Me.lblFile2.Text = "New diagram:"
         '
         'txtFile2
         '
@@ -137,10 +137,10 @@ Partial Class Main
 
     End Sub
     Friend WithEvents tblInput As System.Windows.Forms.TableLayoutPanel
-    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents lblFile As System.Windows.Forms.Label
     Friend WithEvents txtFile As System.Windows.Forms.TextBox
     Friend WithEvents btnFile As System.Windows.Forms.Button
-    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lblFile2 As System.Windows.Forms.Label
     Friend WithEvents txtFile2 As System.Windows.Forms.TextBox
     Friend WithEvents btnFile2 As System.Windows.Forms.Button
     Friend WithEvents flowOptions As System.Windows.Forms.FlowLayoutPanel
