@@ -1,5 +1,6 @@
 // Stand-in for the native 3D scene library and its window that GeomView (src/stepctl) calls
-// through Module1, with its types SGRoot (a scene) and HWND__ (the window); compiled into stepctl.
+// through NativeMethods, with its types SGRoot (a scene) and HWND__ (the window); compiled into
+// stepctl.
 // A design's scene places its shape representations through shape_representation_relationships
 // (rep_2 places rep_1), starting from each shape that no relation places; a shape's product
 // definitions and a relation's assembly occurrence (through context_dependent_shape_representation)
@@ -18,7 +19,7 @@ public struct HWND__ { public int unused; }
 
 public struct SGRoot { public int index; }
 
-public static unsafe partial class Module1
+public static unsafe partial class NativeMethods
 {
   class Scene
   {

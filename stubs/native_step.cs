@@ -1,5 +1,5 @@
-// Stand-in for the native STEP data library that GeomView (src/stepctl) calls through Module1,
-// with its types RoseDesign and RoseObject; compiled into stepctl. A plain Part 21 reader: a
+// Stand-in for the native STEP data library that GeomView (src/stepctl) calls through
+// NativeMethods, with its types RoseDesign and RoseObject; compiled into stepctl. A plain Part 21 reader: a
 // design keeps its instances by id with their type names, the header's schema name and the
 // instances of each type; a complex instance is an instance of each of its parts. The attributes
 // of the product-structure types (table Atts) are read by name, each part's by that part's names,
@@ -15,7 +15,7 @@ public struct RoseDesign { public int index; }
 
 public struct RoseObject { public int design; public uint id; }
 
-public static unsafe partial class Module1
+public static unsafe partial class NativeMethods
 {
   // Attribute names in file order.
   static readonly Dictionary<string, string[]> Atts = new Dictionary<string, string[]>

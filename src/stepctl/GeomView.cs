@@ -35,14 +35,14 @@ namespace stepctl
         {
           // In the designer the native window does not exist, so Rotate is reported instead of
           // asking the native layer.
-          return DesignMode? MouseModeValue.Rotate : (MouseModeValue)Module1.get_gl_control_mouse_l(glwin);
+          return DesignMode? MouseModeValue.Rotate : (MouseModeValue)NativeMethods.get_gl_control_mouse_l(glwin);
         }
       set
       {
         // Outside the designer every value is passed to the native control as its integer flag
         // set; the designer ignores writes.
         if(!DesignMode)
-          Module1.set_gl_control_mouse_l(glwin, (int) value);
+          NativeMethods.set_gl_control_mouse_l(glwin, (int) value);
         mouse_mode = value;
       }
     }
@@ -53,17 +53,17 @@ namespace stepctl
       {
         // With no design loaded, or in the designer, zoom reads as 1.0 rather than querying the
         // native control.
-        return DesignMode? 1.0 : (design==null? 1.0 : Module1.gl_control_get_zoom(glwin));
+        return DesignMode? 1.0 : (design==null? 1.0 : NativeMethods.gl_control_get_zoom(glwin));
       }
       set
       {
         if(!DesignMode && design != null)
-          Module1.gl_control_zoom(glwin, value);
+          NativeMethods.gl_control_zoom(glwin, value);
       }
     }
     unsafe public void ZoomAll()
     {
-      Module1.gl_control_zoom_visible(glwin);
+      NativeMethods.gl_control_zoom_visible(glwin);
     }
 
     public delegate void PickHandler(long eid, double x, double y, double z);
@@ -78,7 +78,7 @@ namespace stepctl
         }
       else
         {
-          RoseObject* ro = Module1.rose_find_object(design, (uint) eid);
+          RoseObject* ro = NativeMethods.rose_find_object(design, (uint) eid);
           if(ro==null)
             {
               result = string.Empty;
@@ -87,7 +87,7 @@ namespace stepctl
             {
               // Type names are returned upper-cased using invariant culture so comparisons do not
               // depend on the user's locale.
-              result = Marshal.PtrToStringAnsi((IntPtr) Module1.rose_op_name(Module1.rose_object_type(ro))).ToUpperInvariant();
+              result = Marshal.PtrToStringAnsi((IntPtr) NativeMethods.rose_op_name(NativeMethods.rose_object_type(ro))).ToUpperInvariant();
             }
         }
       
@@ -96,7 +96,7 @@ namespace stepctl
     unsafe public string GetHeaderSchema()
     {
       // Unlike the other lookups, this passes the design on even when it is null.
-      sbyte* schema = Module1.stix_get_schema_name(design);
+      sbyte* schema = NativeMethods.stix_get_schema_name(design);
       string result;
       if(schema==null)
         {
@@ -189,14 +189,14 @@ namespace stepctl
         }
       else
         {
-          RoseObject* ro = Module1.rose_find_object(design, (uint) eid);
+          RoseObject* ro = NativeMethods.rose_find_object(design, (uint) eid);
           if(ro==null)
             {
               result = string.Empty;
             }
           else
             {
-              result = Marshal.PtrToStringAnsi((IntPtr) Module1.rose_get_attribute_ptr(ro, att, 0));
+              result = Marshal.PtrToStringAnsi((IntPtr) NativeMethods.rose_get_attribute_ptr(ro, att, 0));
             }
         }
       return result;
@@ -207,19 +207,19 @@ namespace stepctl
     unsafe public bool Open(string filename)
     {
       IntPtr fn = Marshal.StringToHGlobalAnsi(filename);
-      RoseDesign* d = Module1.rose_read_design((sbyte*) fn);
+      RoseDesign* d = NativeMethods.rose_read_design((sbyte*) fn);
       Marshal.FreeHGlobal(fn);
       if(d==null)
         return false;
       design = d;
-      gl = Module1.sg_make_scene(design);
+      gl = NativeMethods.sg_make_scene(design);
       if(glwin==null)
         {
-          glwin = Module1.gl_control_create((HWND__*) Handle.ToPointer());
+          glwin = NativeMethods.gl_control_create((HWND__*) Handle.ToPointer());
           Control.FromHandle((IntPtr) glwin).MouseClick += GlClick;
           MouseMode = mouse_mode;
         }
-      Module1.gl_control_set_scene(glwin, gl);
+      NativeMethods.gl_control_set_scene(glwin, gl);
       return true;
     }
 
@@ -230,7 +230,7 @@ namespace stepctl
       if(((int) mode & VIEW_PICK)==0)
         return;
       double* pt = stackalloc double[3];
-      long eid = Module1.gl_control_pick(glwin, e.X, e.Y, pt);
+      long eid = NativeMethods.gl_control_pick(glwin, e.X, e.Y, pt);
       if(eid==0)
         return;
       if(mode==MouseModeValue.PickFace)
@@ -253,20 +253,20 @@ namespace stepctl
       if(design==null)
         return ids;
       fixed(byte* t = Ansi(type))
-        for(int i=0; i<Module1.rose_extent_size(design, (sbyte*) t); i++)
-          ids.Add(Module1.rose_object_id(Module1.rose_extent_get(design, (sbyte*) t, i)));
+        for(int i=0; i<NativeMethods.rose_extent_size(design, (sbyte*) t); i++)
+          ids.Add(NativeMethods.rose_object_id(NativeMethods.rose_extent_get(design, (sbyte*) t, i)));
       return ids;
     }
 
     // The id of the instance that an attribute refers to; 0 for none.
     unsafe long GetRefID(long eid, string att)
     {
-      RoseObject* ro = (design==null || eid==0)? null : Module1.rose_find_object(design, (uint) eid);
+      RoseObject* ro = (design==null || eid==0)? null : NativeMethods.rose_find_object(design, (uint) eid);
       if(ro==null)
         return 0;
       fixed(byte* a = Ansi(att))
-        ro = Module1.rose_get_attribute_obj(ro, (sbyte*) a, 0);
-      return ro==null? 0 : Module1.rose_object_id(ro);
+        ro = NativeMethods.rose_get_attribute_obj(ro, (sbyte*) a, 0);
+      return ro==null? 0 : NativeMethods.rose_object_id(ro);
     }
 
     // The instances of a type whose attribute refers to eid.
@@ -369,44 +369,44 @@ namespace stepctl
 
     unsafe public bool IsSceneGraph(long eid)
     {
-      return gl!=null && Module1.sg_has_node(gl, (uint) eid);
+      return gl!=null && NativeMethods.sg_has_node(gl, (uint) eid);
     }
 
     unsafe public bool IsVisible(long eid)
     {
-      return Module1.sg_get_visible(gl, (uint) eid);
+      return NativeMethods.sg_get_visible(gl, (uint) eid);
     }
 
     unsafe public void VisibleInstance(long eid, bool yn)
     {
-      Module1.sg_set_visible(gl, (uint) eid, yn);
+      NativeMethods.sg_set_visible(gl, (uint) eid, yn);
     }
 
     unsafe public void VisibleAll()
     {
-      Module1.sg_show_all(gl);
+      NativeMethods.sg_show_all(gl);
     }
 
     // rgb as Color.ToArgb gives it.
     unsafe public void ColorInstance(long eid, int rgb)
     {
-      Module1.sg_set_color(gl, (uint) eid, rgb);
+      NativeMethods.sg_set_color(gl, (uint) eid, rgb);
     }
 
     // all: every instance, not only eid, goes back to the default colour.
     unsafe public void ColorDefault(long eid, bool all)
     {
-      Module1.sg_reset_color(gl, (uint) eid, all);
+      NativeMethods.sg_reset_color(gl, (uint) eid, all);
     }
 
     unsafe public void TransparentInstance(long eid, bool yn)
     {
-      Module1.sg_set_transparent(gl, (uint) eid, yn);
+      NativeMethods.sg_set_transparent(gl, (uint) eid, yn);
     }
 
     unsafe public void TransparentDefault(long eid, bool all)
     {
-      Module1.sg_reset_transparent(gl, (uint) eid, all);
+      NativeMethods.sg_reset_transparent(gl, (uint) eid, all);
     }
 
     unsafe RoseDesign* design;
